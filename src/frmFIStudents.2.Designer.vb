@@ -1,0 +1,49 @@
+Partial Class frmFIStudents
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents txtCG2Hphone As System.Windows.Forms.TextBox
+    Friend WithEvents txtCG2Add4 As System.Windows.Forms.TextBox
+    Friend WithEvents txtCG2Add3 As System.Windows.Forms.TextBox
+    Friend WithEvents txtCG2Add2 As System.Windows.Forms.TextBox
+    Friend WithEvents txtCG2Add1 As System.Windows.Forms.TextBox
+    Friend WithEvents txtCG2Name As System.Windows.Forms.TextBox
+    Friend WithEvents txtCG1Email As System.Windows.Forms.TextBox
+    Friend WithEvents txtCG1Cphone As System.Windows.Forms.TextBox
+    Friend WithEvents txtCG1Wphone As System.Windows.Forms.TextBox
+    Friend WithEvents txtCG1Hphone As System.Windows.Forms.TextBox
+    Friend WithEvents txtCG1Add4 As System.Windows.Forms.TextBox
+    Friend WithEvents txtCG1Add3 As System.Windows.Forms.TextBox
+    Friend WithEvents txtCG1Add2 As System.Windows.Forms.TextBox
+    Friend WithEvents txtCG1Add1 As System.Windows.Forms.TextBox
+    Friend WithEvents txtCG1Name As System.Windows.Forms.TextBox
+    Friend WithEvents Label83 As System.Windows.Forms.Label
+    Friend WithEvents Label82 As System.Windows.Forms.Label
+    Friend WithEvents Label81 As System.Windows.Forms.Label
+    Friend WithEvents Label80 As System.Windows.Forms.Label
+    Friend WithEvents Label79 As System.Windows.Forms.Label
+    Friend WithEvents Label78 As System.Windows.Forms.Label
+    Friend WithEvents Label77 As System.Windows.Forms.Label
+    Friend WithEvents Label76 As System.Windows.Forms.Label
+    Friend WithEvents Label75 As System.Windows.Forms.Label
+    Friend WithEvents Label74 As System.Windows.Forms.Label
+    Friend WithEvents Label73 As System.Windows.Forms.Label
+    Friend WithEvents Label72 As System.Windows.Forms.Label
+    Friend WithEvents Label71 As System.Windows.Forms.Label
+    Friend WithEvents Label70 As System.Windows.Forms.Label
+    Friend WithEvents Label84 As System.Windows.Forms.Label
+    Friend WithEvents grdCGComments As FlexCell.Grid
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents TableLayoutPanel4 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents Panel21 As System.Windows.Forms.Panel
+    Friend WithEvents TableLayoutPanel5 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents Panel22 As System.Windows.Forms.Panel
+    Friend WithEvents TabControl2 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage17 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage18 As System.Windows.Forms.TabPage
+    Friend WithEvents cmdCopyx106 As System.Windows.Forms.Button
+    Friend WithEvents cmdCopyx105 As System.Windows.Forms.Button
+    Friend WithEvents cmdCopyx104 As System.Windows.Forms.Button
+    Friend WithEvents cmdCopyx103 As System.Windows.Forms.Button
+    Friend WithEvents cmdCopyx102 As System.Windows.Forms.Button
+End Class
