@@ -1201,19 +1201,13 @@ Public Class WDABase
                 sTemp = sLeft(sTemp, Len(sTemp) - 1)
             End If
 
-            ' lRecid is joined into the text as a number. Only the SET values and the date and
-            ' time go through parameters.
-            SQL = "UPDATE [Appointments] SET " & sTemp & " WHERE [ID] = " & lRecid & " and [Appointment_date] = ? and [Appointment_time] = ?"
+            ' lRecid is joined into the text as a number. Only the SET values go through
+            ' parameters.
+            SQL = "UPDATE [Appointments] SET " & sTemp & " WHERE [ID] = " & lRecid
             InitialiseCommand()
             For iParam = 0 To oValues.Count - 1
                 Command.Parameters.AddWithValue("@p" & iParam, oValues(iParam))
             Next
-            ' These two bind to the date and time marks in the WHERE clause, so they must stay
-            ' after the loop above. The row is matched on ID and on the date and time now in
-            ' sAppDetails(1) and (2). A stored row holding a different date or time is not
-            ' updated.
-            Command.Parameters.AddWithValue("[Appointment_date]", "" & sAppDetails(1))
-            Command.Parameters.AddWithValue("[Appointment_time]", "" & sAppDetails(2))
         End If
 
         OpenConnection()

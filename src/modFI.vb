@@ -586,8 +586,9 @@ L0:
         Dim wda As New WDABase
         wda.OpenConnection()
         wda.SQL = "Select * from [Structests] where [Title] = '" & sTest & "'"
-        wda.InitialiseCommand()
-        Dim iTemp As Integer = wda.Command.ExecuteNonQuery()
+        Dim dt As New DataTable
+        wda.FillDataTable(dt)
+        Dim iTemp As Integer = dt.Rows.Count
         wda.Dispose()
         If iTemp = 0 Then
             Try
@@ -615,7 +616,7 @@ L0:
             wda.FillDataTable(dt)
             If dt.Rows.Count > 0 Then
                 Dim dr As DataRow = dt.Rows(0)
-                sOput = dr(0)
+                sOput = "" & dr(0)
             End If
             wda.Dispose()
         Catch ExcDB As System.Data.OleDb.OleDbException
@@ -677,8 +678,10 @@ L0:
             Try
                 Dim wda1 As New WDABase
                 wda1.OpenConnection()
-                wda1.SQL = "Delete * from [" & sTablename & "] where [" & sFieldname & "] = '" & twinapostrophes(sFieldentry) & "'"
+                wda1.SQL = "Insert Into [" & sTablename & "] ([" & sTestfield & "], [" & sFieldname & "]) Values (?, ?)"
                 wda1.InitialiseCommand()
+                wda1.Command.Parameters.AddWithValue(sTestfield, sTestvalue)
+                wda1.Command.Parameters.AddWithValue(sFieldname, sFieldentry)
                 iTemp = wda1.Command.ExecuteNonQuery()
                 wda1.Dispose()
             Catch ExcDB As System.Data.OleDb.OleDbException

@@ -1,0 +1,58 @@
+Imports System.IO
+Public Class StartTests
+    <Fact>
+    Public Sub Start_on_empty_folder_makes_database_signs_in_and_opens_again()
+        Dim sFolder As String = new_database()
+        Assert.True(File.Exists(Path.Combine(sFolder, "fi.mdb")))
+        Assert.True(sign_in("admin", "admin"))
+        Assert.False(bFIStudent)
+        read_settings()
+        Dim frm As New frmFIMain
+        Assert.NotNull(frm.MenuStrip1)
+        frm.Dispose()
+        Dim iSteps As Integer = rows("Select * from [Structests]").Rows.Count
+        open_database()
+        Assert.Equal(iSteps, rows("Select * from [Structests]").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub Sign_in_refuses_wrong_password_and_unknown_logon()
+        new_database()
+        Assert.False(sign_in("admin", "wrong"))
+        Assert.False(sign_in("nobody", "admin"))
+        Assert.False(sign_in("", ""))
+    End Sub
+
+    <Fact>
+    Public Sub Student_signs_in_with_own_decoded_password()
+        new_database()
+        Dim sCode As String = ""
+        Dim bBad As Boolean
+        encode_password("4321", sCode, bBad)
+        Dim wda As New WDABase
+        wda.SQL = "INSERT INTO [Students] ([Family name],[First names],[Logon],[Password]) VALUES (?,?,?,?)"
+        wda.InitialiseCommand()
+        wda.Command.Parameters.AddWithValue("a", "Smith")
+        wda.Command.Parameters.AddWithValue("b", "Ann")
+        wda.Command.Parameters.AddWithValue("c", "smith")
+        wda.Command.Parameters.AddWithValue("d", sCode)
+        wda.OpenConnection()
+        wda.Command.ExecuteNonQuery()
+        wda.Dispose()
+        Assert.False(sign_in("smith", "1234"))
+        Assert.True(sign_in("smith", "4321"))
+        Assert.True(bFIStudent)
+        Assert.Equal("Ann Smith", sUsername)
+        Assert.True(lStudentpassed > 0)
+    End Sub
+
+    <Fact>
+    Public Sub Password_encoding_round_trips()
+        Dim sCode As String = ""
+        Dim bBad As Boolean
+        encode_password("ab 12", sCode, bBad)
+        Assert.False(bBad)
+        Assert.NotEqual("ab 12", sCode)
+        Assert.Equal("ab 12", decode_password(sCode))
+    End Sub
+End Class
