@@ -13,7 +13,7 @@ Partial Public Class frmFISchedule
 	''' Copies this user's non-student entries for the seven shown days into every later week,
 	''' stopping once a date falls past the current year.
 	''' </summary>
-	Private Sub cmdRepeat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub cmdRepeat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRepeat.Click
 		
 		Dim bfinished As Boolean
 		Dim bExists As Boolean
@@ -124,8 +124,12 @@ Partial Public Class frmFISchedule
 
                                         'Save the record of it doesn't already exist
                                         If Not bfinished Then
+                                            Dim lNew As Long = 0
                                             WDA = New WDABase
-                                            WDA.save_appointment(0, "")
+                                            WDA.save_appointment(lNew, "")
+                                            WDA.Dispose()
+                                            WDA = New WDABase
+                                            WDA.save_appointment(lNew, "[Purpose],[Notified],[Before]")
                                             WDA.Dispose()
                                         End If
 
@@ -150,6 +154,17 @@ Partial Public Class frmFISchedule
 	End Sub
 	
 	
+    Private Sub frmFISchedule_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        'the current week, Monday to Sunday, for the signed-in advisor
+        Dim dMonday As Date = DateAdd(DateInterval.Day, 1 - Weekday(Today, FirstDayOfWeek.Monday), Today)
+        ReDim sDaydates(7)
+        For i As Integer = 1 To 7
+            sDaydates(i) = Format(DateAdd(DateInterval.Day, i - 1, dMonday), "dd/MM/yyyy")
+        Next
+        slUsername = sAppuser
+        lblWeek.Text = sDaydates(1) & " - " & sDaydates(7) & "   " & slUsername
+    End Sub
+
     Private Sub txtStudent_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtStudent.TextChanged
 
 	End Sub

@@ -9,6 +9,19 @@ Public Module TestDb
         Return sFolder
     End Function
 
+    ''' <summary>Answers each modal box (MsgBox and dialogs) that opens while the test runs.</summary>
+    Public Function answer_dialogs(ByVal oAnswer As System.Windows.Forms.DialogResult) As System.Windows.Forms.Timer
+        Dim tmr As New System.Windows.Forms.Timer With {.Interval = 200}
+        AddHandler tmr.Tick, Sub()
+                                 Dim oForms = System.Windows.Forms.Application.OpenForms
+                                 For i As Integer = oForms.Count - 1 To 0 Step -1
+                                     If oForms(i).Modal Then oForms(i).DialogResult = oAnswer
+                                 Next
+                             End Sub
+        tmr.Start()
+        Return tmr
+    End Function
+
     Public Function rows(ByVal sSql As String) As DataTable
         Dim wda As New WDABase
         Dim dt As New DataTable
