@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Collections.Generic
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 ''' <summary>A fresh data folder with a new database made by the program's own start.</summary>
 Public Module TestDb
@@ -20,6 +21,50 @@ Public Module TestDb
                              End Sub
         tmr.Start()
         Return tmr
+    End Function
+
+    ''' <summary>Runs what prints, closes the modal boxes it opens and returns the previewed document.</summary>
+    Public Function print_and_capture(ByVal oPrint As Action) As C1.C1PrintDocument.C1PrintDocument
+        Dim oDoc As C1.C1PrintDocument.C1PrintDocument = Nothing
+        Dim tmr As New System.Windows.Forms.Timer With {.Interval = 200}
+        AddHandler tmr.Tick, Sub()
+                                 Dim oForms = System.Windows.Forms.Application.OpenForms
+                                 For i As Integer = oForms.Count - 1 To 0 Step -1
+                                     If oForms(i).Modal Then
+                                         Dim oStack As New Stack(Of System.Windows.Forms.Control)
+                                         oStack.Push(oForms(i))
+                                         Do While oStack.Count > 0
+                                             Dim ctl = oStack.Pop()
+                                             If TypeOf ctl Is C1.Win.C1PrintPreview.C1PrintPreview Then oDoc = CType(ctl, C1.Win.C1PrintPreview.C1PrintPreview).Document
+                                             For Each child As System.Windows.Forms.Control In ctl.Controls
+                                                 oStack.Push(child)
+                                             Next
+                                         Loop
+                                         oForms(i).DialogResult = System.Windows.Forms.DialogResult.Cancel
+                                     End If
+                                 Next
+                             End Sub
+        tmr.Start()
+        oPrint()
+        tmr.Dispose()
+        Return oDoc
+    End Function
+
+    ''' <summary>The texts of a document's page, its tables' cells included.</summary>
+    Public Function page_text(ByVal oDoc As C1.C1PrintDocument.C1PrintDocument, ByVal iPage As Integer) As String
+        Dim sText As String = ""
+        For Each oItem In oDoc.Pages(iPage)
+            If TypeOf oItem Is C1.C1PrintDocument.RenderText Then sText &= CType(oItem, C1.C1PrintDocument.RenderText).Text & "|"
+            If TypeOf oItem Is C1.C1PrintDocument.RenderTable Then
+                Dim oTable = CType(oItem, C1.C1PrintDocument.RenderTable)
+                For r As Integer = 0 To oTable.Body.Rows.Count - 1
+                    For c As Integer = 0 To oTable.Columns.Count - 1
+                        sText &= oTable.Body.Cell(r, c).RenderText.Text & "|"
+                    Next
+                Next
+            End If
+        Next
+        Return sText
     End Function
 
     Public Function rows(ByVal sSql As String) As DataTable
