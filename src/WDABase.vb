@@ -1029,7 +1029,11 @@ Public Class WDABase
                 q = sLeft(q, Len(q) - 1)
             End If
 
-            SQL = "UPDATE [Students] SET " & q & " WHERE [NSID] = ?"
+            If lRecid > 0 Then
+                SQL = "UPDATE [Students] SET " & q & " WHERE [ID] = ?"
+            Else
+                SQL = "UPDATE [Students] SET " & q & " WHERE [NSID] = ?"
+            End If
             InitialiseCommand()
             For iParam = 0 To oValues.Count - 1
                 ' OleDb binds parameters by position, not by name, so the "@p" names are only
@@ -1038,9 +1042,9 @@ Public Class WDABase
                 Command.Parameters.AddWithValue("@p" & iParam, oValues(iParam))
             Next
             ' This value must be added after all SET values because its "?" sits in the WHERE
-            ' clause at the end of the statement. The row is chosen by NSID from sDetails(14);
-            ' lRecid plays no part in an update.
-            Command.Parameters.AddWithValue("[NSID]", "" & sDetails(14))
+            ' clause at the end of the statement. The row is chosen by its ID lRecid, or, when
+            ' lRecid is 0 (the imports), by NSID from sDetails(14).
+            Command.Parameters.AddWithValue("[NSID]", IIf(lRecid > 0, lRecid, "" & sDetails(14)))
 
         End If
 
@@ -1050,8 +1054,8 @@ Public Class WDABase
 
         CloseConnection()
 
-        ' The new ID is found by SMS Number. If several students share it, the first row returned
-        ' is taken; if none match, lRecid keeps -999.
+        ' The new ID is found by SMS Number. If several students share it, the newest row is
+        ' taken; if none match, lRecid keeps -999.
         If save_new = True Then
 
             Dim oDr As WDABase
@@ -1063,7 +1067,7 @@ Public Class WDABase
             ' explicitly below.
             oDr.OpenConnection()
 
-            oDr.SQL = "Select [ID] from [Students] where [SMS Number] = ?"
+            oDr.SQL = "Select [ID] from [Students] where [SMS Number] = ? order by [ID] desc"
 
             oDr.InitialiseCommand()
             oDr.Command.Parameters.AddWithValue("[SMS Number]", "" & sDetails(1))

@@ -9,6 +9,7 @@ Public Class frmFIChangeddata
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         sDothis = "Delete"
+        Me.DialogResult = DialogResult.OK
         Me.Hide()
 
     End Sub
@@ -47,6 +48,7 @@ Public Class frmFIChangeddata
     ''' Leaves sDothis as it was, so any earlier value remains.
     ''' </summary>
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        Me.DialogResult = DialogResult.Cancel
         Me.Hide()
 
     End Sub

@@ -15,7 +15,9 @@ Public Class frmFIMain
         Panel1.Height = 40
         MenuStrip1.Items.Add(New ToolStripMenuItem("Exit", Nothing, Sub() Me.Close()))
         MenuStrip1.Items.Add(mnuYear)
+        MenuStrip1.Items.Add(New ToolStripMenuItem("Students", Nothing, Sub() frmFIStudents.Show()))
         MenuStrip1.Items.Add(New ToolStripMenuItem("Diary", Nothing, Sub() frmFISchedule.Show()))
+        MenuStrip1.Items.Add(New ToolStripMenuItem("Reports", Nothing, Sub() frmFIPrints.Show()))
         Me.Controls.Add(Panel1)
         Me.Controls.Add(MenuStrip1)
         Me.MainMenuStrip = MenuStrip1

@@ -6,7 +6,7 @@ Partial Public Class frmFIPrints
 
     ' local variables
 
-    Private Sub grdDocs_Click(ByVal Sender As Object, ByVal e As System.EventArgs)
+    Private Sub grdDocs_Click(ByVal Sender As Object, ByVal e As System.EventArgs) Handles grdDocs.Click
 
         Dim frow As Integer = grdDocs.MouseRow()
         iDocrow = frow
@@ -52,7 +52,7 @@ Partial Public Class frmFIPrints
 
     End Sub
 
-    Private Sub rtbDoc_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rtbDoc_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles rtbDoc.Leave
         ' iDocrow is -1 when no row is selected, as after clear_doc; the editor text is then
         ' written nowhere.
         If iDocrow > -1 Then
@@ -113,7 +113,7 @@ Partial Public Class frmFIPrints
             Next x
         End If
     End Sub
-    Private Sub grdData_Click(ByVal Sender As Object, ByVal e As System.EventArgs)
+    Private Sub grdData_Click(ByVal Sender As Object, ByVal e As System.EventArgs) Handles grdData.Click
         ' An empty title means no document has been opened or started, so nothing is inserted or
         ' saved.
         If txtTitle.Text = "" Then
@@ -138,7 +138,7 @@ Partial Public Class frmFIPrints
             End If
         End If
     End Sub
-    Private Sub grdTables_Click(ByVal Sender As Object, ByVal e As System.EventArgs)
+    Private Sub grdTables_Click(ByVal Sender As Object, ByVal e As System.EventArgs) Handles grdTables.Click
         If txtTitle.Text = "" Then
             MsgBox("Please provide a title first")
         Else
@@ -159,7 +159,7 @@ Partial Public Class frmFIPrints
             End If
         End If
     End Sub
-    Private Sub txtTitle_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtTitle_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTitle.GotFocus
         If Not bLoading Then
             ' A new document starts as "Title", so this warning shows only when the box is entered
             ' with no document open.
@@ -170,7 +170,7 @@ Partial Public Class frmFIPrints
 
 
     End Sub
-    Private Sub txtTitle_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtTitle_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTitle.TextChanged
         If Not bLoading Then
             If iDocrow > -1 Then
                 ' Copies the title into the grid on every keystroke without saving. The save
@@ -179,7 +179,7 @@ Partial Public Class frmFIPrints
             End If
         End If
     End Sub
-    Private Sub txtTitle_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtTitle_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTitle.LostFocus
         If Not bLoading Then
             ' An empty title is neither copied to the grid nor saved.
             If txtTitle.Text <> "" Then
@@ -194,7 +194,7 @@ Partial Public Class frmFIPrints
 
     End Sub
 
-    Private Sub cmdNewdoc_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmdNewdoc_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdNewdoc.Click
         txtTitle.Enabled = True
         ' Row 0 is the header, so the scan starts at 1. At most one row may carry the default
         ' title "Title", so no second new document can start while an earlier one is unnamed.
@@ -247,7 +247,7 @@ Partial Public Class frmFIPrints
 
     End Sub
 
-    Private Sub optLandscape2_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub optLandscape2_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles optLandscape2.CheckedChanged
         If Not bLoading Then
             If txtTitle.Text = "" Then
                 MsgBox("Please provide a title first")
@@ -264,7 +264,7 @@ Partial Public Class frmFIPrints
             End If
         End If
     End Sub
-    Private Sub optPortrait2_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub optPortrait2_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles optPortrait2.CheckedChanged
         If Not bLoading Then
             If txtTitle.Text = "" Then
                 MsgBox("Please provide a title first")

@@ -5,7 +5,7 @@ Partial Public Class frmFIPrints
 
     Dim d() As String
 
-    Private Sub frmFIPrints_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmFIPrints_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Panel6.Height = 23
         TabControl1.SelectedIndex = 0
         GroupBox5.Left = 26 : GroupBox5.Top = 200
@@ -27,6 +27,7 @@ Partial Public Class frmFIPrints
             .Items.Add("List of Destinations")
             .Items.Add("List of staff/student appointments")
         End With
+        load_users()
     End Sub
 
     Private Sub c1pp1_Load(sender As Object, e As System.EventArgs)
@@ -60,7 +61,7 @@ Partial Public Class frmFIPrints
             cpdactive = False
         End With
     End Sub
-    Private Sub frmFIPrints_Resize(sender As Object, e As EventArgs)
+    Private Sub frmFIPrints_Resize(sender As Object, e As EventArgs) Handles Me.Resize
         Me.Left = 0 : Me.Top = 0
         Me.Width = frmFIMain.Width - 10
         ' The form fills the height left below the main form's top panel and menu strip, less a
@@ -78,12 +79,12 @@ Partial Public Class frmFIPrints
         cmbUsers.Items.Add("All advisors")
         Dim OK As Boolean
         Dim wda As New WDABase
-        OK = wda.OpenConnection()
+        wda.OpenConnection()
         wda.SQL = "Select * from [Users]"
-        OK = wda.InitialiseCommand()
-        OK = wda.InitialiseDataAdapter()
+        wda.InitialiseCommand()
+        wda.InitialiseDataAdapter()
         Dim dt As New DataTable
-        OK = wda.FillDataTable(dt)
+        wda.FillDataTable(dt)
         ' With no users, the list holds only "All advisors". Otherwise the names come from the
         ' fifth column of each row.
         If dt.Rows.Count > 0 Then
@@ -96,7 +97,7 @@ Partial Public Class frmFIPrints
         cmbUsers.Text = "All advisors"
     End Sub
 
-    Private Sub dtp2_ValueChanged(sender As Object, e As EventArgs)
+    Private Sub dtp2_ValueChanged(sender As Object, e As EventArgs) Handles dtp2.ValueChanged
         Dim d1 As Date = dtp1.Value
         Dim d2 As Date = dtp2.Value
         ' DateDiff counts whole days from d1 to d2, so the result is negative only when the end
@@ -107,7 +108,7 @@ Partial Public Class frmFIPrints
         End If
     End Sub
 
-    Private Sub dtp1_ValueChanged(sender As Object, e As EventArgs)
+    Private Sub dtp1_ValueChanged(sender As Object, e As EventArgs) Handles dtp1.ValueChanged
         Dim d1 As Date = dtp1.Value
         Dim d2 As Date = dtp2.Value
         ' This is the same check as in dtp2_ValueChanged, so changing either picker triggers the

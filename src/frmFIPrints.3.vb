@@ -36,6 +36,8 @@ Partial Public Class frmFIPrints
         End If
 
         Me.Cursor = Cursors.WaitCursor
+        ' no heading block on a new page: this report has its own
+        iPurpose = 0
         setup_grdanalysis(0)
         grdAnalysis.Rows = 11
         For i = 7 To 14
@@ -90,10 +92,10 @@ Partial Public Class frmFIPrints
                         ' Only the previous counted row is compared, so the same student on
                         ' another date is counted again. Out-of-range and -999 rows leave sLast
                         ' unchanged.
-                        If (datarow(3) & datarow(4)) <> sLast Then
+                        If (datarow(1) & datarow(3) & datarow(4)) <> sLast Then
                             ' we have something that is within the time range
                             ' Do we want to ignore duplicate appointments? test on student name
-                            sLast = CType((datarow(3) & datarow(4)), String)
+                            sLast = CType((datarow(1) & datarow(3) & datarow(4)), String)
                             ' Negative student IDs go only to the totals row in column 19. They do
                             ' not raise incount, so a period holding only these still reports that
                             ' nothing was found.

@@ -15,6 +15,8 @@ Partial Public Class frmFIPrints
             Exit Sub
         End If
         Me.Cursor = Cursors.WaitCursor
+        ' the form's iPurpose, not the local one: no heading block on a new page
+        Me.iPurpose = 0
 
         Call setup_grdanalysis(1)
         ' Rows is reset to 2 so that purpose rows start straight after the two heading rows. "Not
@@ -75,10 +77,10 @@ Partial Public Class frmFIPrints
                     iDateTmp1 = Val(sTmp1)
                     ' Rows whose column 4 is -999 are never counted.
                     If iDateTmp1 >= iDate1 And iDateTmp1 <= iDate2 And datarow(4) <> -999 Then
-                        ' Only consecutive rows with the same values in columns 3 and 4 are
+                        ' Only consecutive rows with the same values in columns 1, 3 and 4 are
                         ' counted once. The ORDER BY must keep such rows next to each other.
-                        If datarow(3) & datarow(4) <> sTmp4 Then
-                            sTmp4 = datarow(3) & datarow(4)
+                        If datarow(1) & datarow(3) & datarow(4) <> sTmp4 Then
+                            sTmp4 = datarow(1) & datarow(3) & datarow(4)
                             iRow = -1 ' Should probably be 0 actually
                             sPurpose = "" & oDataTable.Rows(i).Item(6)
                             ' The search starts at row 2 because rows 0 and 1 hold the headings.
@@ -360,14 +362,14 @@ Partial Public Class frmFIPrints
         End With
     End Sub
 
-    Private Sub cmdPredesignedlists_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmdPredesignedlists_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdPredesignedlists.Click
         Call clear_buttons()
         Me.cmdPredesignedlists.ForeColor = Color.White
         Me.cmdPredesignedlists.BackColor = Color.FromArgb(255, 0, 105, 255)
         Me.TabControl1.SelectedIndex = 3
     End Sub
 
-    Private Sub cmdPrintLists_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdPrintLists_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrintLists.Click
         ' The index order here must match the order of the entries in lstLists. Any other
         ' selection, including none, prints nothing.
         If Me.lstLists.SelectedIndex = 0 Then

@@ -43,9 +43,10 @@ Partial Public Class frmFIPrints
             .PageFooter.Height = 0.5
 
             .PageHeader.RenderText.Style.TextAlignHorz = C1.C1PrintDocument.AlignHorzEnum.Left
-            .PageHeader.RenderText.Text = sSitename & "        Literacy / Numeracy details"
+            .PageHeader.RenderText.Text = sSitename & "        Analysis of student entries"
             .PageFooter.RenderText.Style.TextAlignHorz = C1.C1PrintDocument.AlignHorzEnum.Left
             .PageFooter.RenderText.Style.TextAlignVert = C1.C1PrintDocument.AlignVertEnum.Center
+            .PageFooter.RenderText.Text = "Date of printing : " & Format$(Date.Today, "dd/MM/yyyy")
         End With
 
         bStarted = False                        'Flag to indicate a started document
@@ -114,12 +115,12 @@ Partial Public Class frmFIPrints
                              "[Skills12], [Skills13], [Skills14] from [Students]"
                     shead1 = shead1 & "skills"
                 ElseIf Me.optFavsubs.Checked Then
-                    .SQL = "Select [Yearlevel], [Gender], [Ethnicity], [Favsubs7], [Favsubs8], [Favsubs9], [Favsubs10], [Favsubs11], " & _
-                             "[Favsubs12], [Favsubs13], [Favsubs14] from [Students]"
+                    .SQL = "Select [Yearlevel], [Gender], [Ethnicity], [Favsubjects7], [Favsubjects8], [Favsubjects9], [Favsubjects10], [Favsubjects11], " & _
+                             "[Favsubjects12], [Favsubjects13], [Favsubjects14] from [Students]"
                     shead1 = shead1 & "favourite subjects"
                 ElseIf Me.optBestsubs.Checked Then
-                    .SQL = "Select [Yearlevel], [Gender], [Ethnicity], [Bestsubs7], [Bestsubs8], [Bestsubs9], [Bestsubs10], [Bestsubs11], " & _
-                         "[Bestsubs12], [Bestsubs13], [Bestsubs14] from [Students]"
+                    .SQL = "Select [Yearlevel], [Gender], [Ethnicity], [Bestsubjects7], [Bestsubjects8], [Bestsubjects9], [Bestsubjects10], [Bestsubjects11], " & _
+                         "[Bestsubjects12], [Bestsubjects13], [Bestsubjects14] from [Students]"
                     shead1 = shead1 & "best subjects"
                 ElseIf Me.optValues.Checked Then
                     .SQL = "Select [Yearlevel], [Gender], [Ethnicity], [Values7], [Values8], [Values9], [Values10], [Values11], " & _

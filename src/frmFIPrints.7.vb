@@ -47,6 +47,7 @@ Partial Public Class frmFIPrints
         Me.cpd1.PageHeader.RenderText.Text = sSitename & "        Events attended"
         Me.cpd1.PageFooter.RenderText.Style.TextAlignHorz = C1.C1PrintDocument.AlignHorzEnum.Left
         Me.cpd1.PageFooter.RenderText.Style.TextAlignVert = C1.C1PrintDocument.AlignVertEnum.Center
+        Me.cpd1.PageFooter.RenderText.Text = "Date of printing : " & Format$(Date.Today, "dd/MM/yyyy")
 
         ' The grid must be reset before fill_years adds one labelled row per event for each
         ' selected year.

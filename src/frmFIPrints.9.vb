@@ -131,7 +131,7 @@ Partial Public Class frmFIPrints
     ''' iPurpose picks the heading block repeated at the top of each new page. It must be set before
     ''' rendering starts, and any value outside 1 to 6 prints no heading.
     ''' </summary>
-    Private Sub cpd1_NewPageStarted(ByVal sender As C1.C1PrintDocument.C1PrintDocument, ByVal e As C1.C1PrintDocument.NewPageStartedEventArgs)
+    Private Sub cpd1_NewPageStarted(ByVal sender As C1.C1PrintDocument.C1PrintDocument, ByVal e As C1.C1PrintDocument.NewPageStartedEventArgs) Handles cpd1.NewPageStarted
         If iPurpose = 1 Then
             print_UDHeadings()
         ElseIf iPurpose = 2 Then
@@ -146,299 +146,8 @@ Partial Public Class frmFIPrints
             print_AnalysisHeadings()
         End If
     End Sub
-    ''' <summary>
-    ''' Counts credits per student from sPassed and returns either all ten group totals or one
-    ''' figure or pass flag picked by iRequest. Unknown iRequest values return "".
-    ''' </summary>
-    Private Function calculate_literacy_and_numeracy(ByVal sPassed As String, ByVal iRequest As Integer) As String
-        'order that the values are passed to the grid array
-        'L_E_M_M | L_E_M_F |
-        'L_E_N_M_M | L_E_N_M_F |
-        'L_E_N_M |
-        'L_E_N_F |
-        'R_B_E_M | R_B_E_F |
-        'R_E_M | R_E_F |
-        'W_S_E_M | W_S_E_F |
-        'WRITING ITEMS
-        'W_L_E_M | W_L_E_F |
-        'W_L_F_M | W_L_F_F |
-        'W_V_E_M | W_V_E_F |
-        'W_T_E_M | W_T_E_F |
-        'W_T_F_M | W_T_F_F |
 
-        'NUMERACY ITEMS
-        'N_R_M |
-        'N_R_F |
-        'N_G_M_M | N_G_M_F |
-        'N_S_D_S_M | N_S_D_S_F |
-        'N_S_I_M | N_I_F |
-        'N_S_S_S_S_M | N_S_S_S_S_F 
-        Static sValueslist(10) As String
-        ' The standards lists are built once and kept between calls. If the file is missing,
-        ' bLoaded stays false, so the message shows again on every call and every list stays "|",
-        ' matching nothing.
-        Static bLoaded As Boolean
-        Dim iFile As Integer
-        Dim L1, i, iMark, iValue, iTimes As Integer
-        Dim sRead As String
-        Dim iTopic As Long
-        Dim sPart1, sPart2, sPart3, sPart5, sPart6 As String
-
-        Dim iMale(10) As Integer
-        calculate_literacy_and_numeracy = ""
-        If Not bLoaded Then
-            For i = 1 To 10
-                sValueslist(i) = "|"
-            Next i
-
-            If Dir(sDbasepath & "/standards.txt") = "" Then
-                MsgBox("Unable to find the file of standards" & vbCr _
-                       & "Unable to determin literacy and numeracy")
-            Else
-                iFile = FreeFile()
-                FileOpen(iFile, sDbasepath & "/standards.txt", OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
-                Do While Not EOF(iFile)
-                    sRead = LineInput(iFile)
-                    iValue = InStr(sRead, "*")
-                    If iValue > 0 Then
-                        ' The first field before "*" is the topic. Up to four more "*" fields
-                        ' follow, and iMark keeps the last one read, or 0 if none.
-                        iTopic = Val(sLeft(sRead, iValue - 1))
-                        sRead = sRight(sRead, Len(sRead) - iValue)
-                        iMark = 0
-                        For L1 = 1 To 4
-                            iValue = InStr(sRead, "*")
-                            If iValue > 0 Then
-                                iMark = Val(sLeft(sRead, iValue - 1))
-                                sRead = sRight(sRead, Len(sRead) - iValue)
-                            End If
-                        Next L1
-
-                        ' The ElseIf order matters: a line is filed under the first pattern it
-                        ' matches, so a line matching both "*Y*I*" and "*B*I*" only reaches the
-                        ' first branch.
-                        If InStr(sRead, "*Y*I*") > 0 Or InStr(sRead, "*Y*E*") > 0 Or iTopic = 93001 Then
-
-                            If iMark = 1 Then
-                                ' Topics are wrapped in pipes for the lookup so that 9300 cannot
-                                ' match inside 93001.
-                                If InStr(sValueslist(2), "|" & iTopic.ToString & "|") = 0 Then
-                                    sValueslist(2) = sValueslist(2) & iTopic.ToString & "|"
-                                End If
-                            End If
-
-
-                        ElseIf InStr(sRead, "*Y*N*I*") > 0 Or InStr(sRead, "*Y*N*E*") > 0 Or iTopic = 93202 Then
-
-                            If InStr(sValueslist(1), "|" & iTopic.ToString & "|") = 0 Then
-                                sValueslist(1) = sValueslist(1) & iTopic.ToString & "|"
-                            End If
-
-
-                        ElseIf InStr(sRead, "*B*I*") > 0 Or InStr(sRead, "*B*E*") > 0 Then
-
-                            If iMark = 1 Then
-                                If InStr(sValueslist(2), "|" & iTopic.ToString & "|") = 0 Then
-                                    sValueslist(2) = sValueslist(2) & iTopic.ToString & "|"
-                                End If
-                            Else
-                                If InStr(sValueslist(6), "|" & iTopic.ToString & "|") = 0 Then
-                                    sValueslist(6) = sValueslist(6) & iTopic.ToString & "|"
-                                End If
-                            End If
-                        ElseIf InStr(sRead, "*R*I*") > 0 Or InStr(sRead, "*R*E*") > 0 Then
-                            If iMark = 1 Then
-                                If InStr(sValueslist(2), "|" & iTopic.ToString & "|") = 0 Then
-                                    sValueslist(2) = sValueslist(2) & iTopic.ToString & "|"
-                                End If
-                            Else
-                                If InStr(sValueslist(4), "|" & iTopic.ToString & "|") = 0 Then
-                                    sValueslist(4) = sValueslist(4) & iTopic.ToString & "|"
-                                End If
-                            End If
-
-                        ElseIf InStr(sRead, "*W*I*") > 0 Or InStr(sRead, "*W*E*") > 0 Then
-
-                            If iMark = 1 Then
-                                If InStr(sValueslist(2), "|" & iTopic.ToString & "|") = 0 Then
-                                    sValueslist(2) = sValueslist(2) & iTopic.ToString & "|"
-                                End If
-                            Else
-                                If InStr(sValueslist(5), "|" & iTopic.ToString & "|") = 0 Then
-                                    sValueslist(5) = sValueslist(5) & iTopic.ToString & "|"
-                                End If
-                            End If
-                        End If
-                    End If
-                    sValueslist(5) = "|90724|90380|8834|8823|12427|12428|12430|12429|12905|12419|12420|12421|12422|"
-                    sValueslist(6) = "|90720|90375|90376|8841|8842|8835|8825|"
-                    sValueslist(7) = "|90721|90722|90723|90726|90377|90378|90379|90381|"
-                    sValueslist(8) = "|90441|80752|90753|7266|90781|90784|90786|90789|7267|7268|"
-                    sValueslist(9) = "|90754|90755|90770|90757|7258|90782|90783|90787|90790|7259|7260|"
-
-                Loop
-                FileClose(iFile)
-                bLoaded = True
-            End If
-        End If
-
-        ' Records end with "~", and fields within a record are split by "|". Text after the last
-        ' "~" is never counted.
-        sRead = sPassed
-        If sRead <> "" Then
-            iValue = InStr(sRead, "~") 'next student
-            Do While iValue > 0
-                iTimes = 1
-                sPart1 = sLeft(sRead, iValue - 1) & "|"
-                sRead = sRight(sRead, Len(sRead) - iValue)
-
-                iValue = InStr(sPart1, "|")
-                sPart3 = ""
-                sPart2 = ""
-                sPart5 = ""
-                ' With iTimes starting at 1, field 2 is the standard, cut at its first space.
-                ' Field 4 is the credit value and field 5 the result code. Field 1 and anything
-                ' past field 5 are ignored.
-                Do While iValue > 0
-                    iTimes = iTimes + 1
-                    If iTimes = 3 Then
-                        sPart2 = sLeft(sPart1, iValue - 1)
-                        If InStr(sPart2, " ") > 0 Then sPart2 = sLeft(sPart2, InStr(sPart2, " "))
-                        sPart2 = "|" & sPart2 & "|"
-
-                    ElseIf iTimes = 5 Then
-                        sPart5 = sLeft(sPart1, iValue - 1)
-                    ElseIf iTimes = 6 Then
-                        sPart3 = sLeft(sPart1, iValue - 1)
-                    End If
-                    sPart1 = sRight(sPart1, Len(sPart1) - iValue)
-                    iValue = InStr(sPart1, "|")
-                Loop
-                ' Only result codes that occur inside "AME" count, such as "A", "M", "E" or "ME".
-                ' An empty code would match InStr, so it is excluded separately.
-                If InStr("AME", sPart3) > 0 And sPart3 <> "" Then
-                    ' Lists are tried from 10 down to 1, and a standard is credited only to the
-                    ' first list that holds it.
-                    If InStr(sValueslist(10), sPart2) > 0 Then
-                        iMale(10) = iMale(10) + Val(sPart5)
-                    ElseIf InStr(sValueslist(9), sPart2) > 0 Then
-                        iMale(9) = iMale(9) + Val(sPart5)
-                    ElseIf InStr(sValueslist(8), sPart2) > 0 Then
-                        iMale(8) = iMale(8) + Val(sPart5)
-                    ElseIf InStr(sValueslist(7), sPart2) > 0 Then
-                        iMale(7) = iMale(7) + Val(sPart5)
-                    ElseIf InStr(sValueslist(6), sPart2) > 0 Then
-                        iMale(6) = iMale(6) + Val(sPart5)
-                    ElseIf InStr(sValueslist(5), sPart2) > 0 Then
-                        iMale(5) = iMale(5) + Val(sPart5)
-                    ElseIf InStr(sValueslist(4), sPart2) > 0 Then
-                        iMale(4) = iMale(4) + Val(sPart5)
-                    ElseIf InStr(sValueslist(3), sPart2) > 0 Then
-                        iMale(3) = iMale(3) + Val(sPart5)
-                    ElseIf InStr(sValueslist(2), sPart2) > 0 Then
-                        iMale(2) = iMale(2) + Val(sPart5)
-                    ElseIf InStr(sValueslist(1), sPart2) > 0 Then
-                        iMale(1) = iMale(1) + Val(sPart5)
-                    End If
-
-                End If
-
-                iValue = InStr(sRead, "~")
-            Loop
-        End If
-
-        ' Request 1 returns all ten totals in order, e.g. "10|0|0|2|4|0|3|0|0|0|".
-        If iRequest = 1 Then
-            sPart6 = ""
-            For i = 1 To 10
-                sPart6 = sPart6 & iMale(i).ToString & "|"
-            Next i
-            calculate_literacy_and_numeracy = sPart6
-
-        ElseIf iRequest = 185 Then
-            calculate_literacy_and_numeracy = iMale(1).ToString
-
-        ElseIf iRequest = 186 Then
-            calculate_literacy_and_numeracy = "No"
-            ' More than 9 means 10 or more credits.
-            If iMale(1) > 9 Then calculate_literacy_and_numeracy = "Passed"
-
-        ElseIf iRequest = 187 Then
-            calculate_literacy_and_numeracy = "No"
-            ' More than 14 means 15 or more credits.
-            If iMale(1) > 14 Then calculate_literacy_and_numeracy = "Passed"
-        ElseIf iRequest = 188 Then
-            calculate_literacy_and_numeracy = iMale(2).ToString
-        ElseIf iRequest = 189 Then
-            calculate_literacy_and_numeracy = "No"
-            If iMale(2) > 9 Then calculate_literacy_and_numeracy = "Passed"
-
-        ElseIf iRequest = 190 Then
-            calculate_literacy_and_numeracy = iMale(4).ToString
-        ElseIf iRequest = 191 Then
-            calculate_literacy_and_numeracy = iMale(5).ToString
-        ElseIf iRequest = 192 Then
-            calculate_literacy_and_numeracy = iMale(6).ToString
-        ElseIf iRequest = 193 Then
-            calculate_literacy_and_numeracy = iMale(7).ToString
-
-        ElseIf iRequest = 194 Then
-            calculate_literacy_and_numeracy = iMale(8).ToString
-
-            'NUMERACY ITEMS
-        ElseIf iRequest = 195 Then
-            calculate_literacy_and_numeracy = iMale(9).ToString
-        ElseIf iRequest = 196 Then
-            calculate_literacy_and_numeracy = iMale(10).ToString
-
-        ElseIf iRequest = 197 Or iRequest = 198 Then
-            ' Group 4 credits are added into group 7 before the checks below, so both count
-            ' together.
-            iMale(7) = iMale(7) + iMale(4)
-            calculate_literacy_and_numeracy = "No"
-            iTimes = iMale(7)
-            ' Each check needs more than 3 credits, i.e. at least 4. When group 5 alone falls
-            ' short, group 7 makes up the difference, and iTimes holds the count carried into the
-            ' group 6 check.
-            If iMale(5) > 3 Then
-                If iRequest = 197 Then calculate_literacy_and_numeracy = "Passed"
-            Else
-                If (iMale(5) + iMale(7)) > 3 Then
-                    If iRequest = 197 Then calculate_literacy_and_numeracy = "Passed"
-                    iTimes = iTimes + iMale(7) - 4
-                End If
-            End If
-            If iMale(6) > 3 Then
-                If iRequest = 198 Then calculate_literacy_and_numeracy = "Passed"
-            Else
-                If (iMale(6) + iTimes) > 3 Then
-                    If iRequest = 198 Then calculate_literacy_and_numeracy = "Passed"
-                End If
-            End If
-
-            ' Groups 8, 9 and 10 are tried only when the first route left the result at "No".
-            If calculate_literacy_and_numeracy = "No" Then
-                iTimes = iMale(10)
-                If iMale(8) > 3 Then
-                    If iRequest = 197 Then calculate_literacy_and_numeracy = "Passed"
-                Else
-                    If (iMale(8) + iMale(10)) > 3 Then
-                        If iRequest = 197 Then calculate_literacy_and_numeracy = "Passed"
-                        iTimes = iTimes + iMale(8) - 4
-                    End If
-                End If
-                If iMale(9) > 3 Then
-                    If iRequest = 198 Then calculate_literacy_and_numeracy = "Passed"
-                Else
-                    If (iMale(9) + iTimes) > 3 Then
-                        If iRequest = 198 Then calculate_literacy_and_numeracy = "Passed"
-                    End If
-                End If
-            End If
-        End If
-    End Function
-
-    Private Sub cmd2csv_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmd2csv_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd2csv.Click
         ' The dialog is preset to ".csv". An unchanged or empty name is taken as no choice, and
         ' nothing is exported.
         sfg1.FileName = ".csv"
@@ -451,13 +160,13 @@ Partial Public Class frmFIPrints
         End If
 
     End Sub
-    Private Sub cmdPredesignedanalyses_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdPredesignedanalyses_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPredesignedanalyses.Click
         clear_buttons()
         cmdPredesignedanalyses.ForeColor = Color.White
         cmdPredesignedanalyses.BackColor = Color.FromArgb(255, 0, 105, 255)
         TabControl1.SelectedIndex = 4
     End Sub
-    Private Sub cmdPrintAnalyses_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdPrintAnalyses_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrintAnalyses.Click
         ' The SelectedIndex values follow the order of the entries in lstAnalyses. Reordering the
         ' list changes which report prints.
         If lstAnalyses.SelectedIndex = 0 Then
@@ -476,10 +185,10 @@ Partial Public Class frmFIPrints
         End If
     End Sub
 
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         setup_grdanalysis(0)
     End Sub
-    Private Sub cmdDocdesign_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdDocdesign_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDocdesign.Click
         clear_buttons()
         ' bLoading is true only while the tab and splitter change. It is false again before the
         ' documents, fonts and fields load.

@@ -152,6 +152,7 @@ Partial Class frmFISelection
         Me.Button1.Size = New System.Drawing.Size(93, 28)
         Me.Button1.TabIndex = 12
         Me.Button1.Text = "Close"
+        Me.Button1.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Button1.UseVisualStyleBackColor = True
         '
         'Label8
@@ -173,6 +174,7 @@ Partial Class frmFISelection
         Me.Label9.Name = "Label9"
         Me.Label9.Size = New System.Drawing.Size(387, 30)
         Me.Label9.TabIndex = 14
+        Me.Label9.Visible = False
         Me.Label9.Text = "Please note that any changes made to selections by students will be" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "recorded on an audit trail which will be vie" & _
             "wed by your careers advisor."
         '

@@ -467,7 +467,7 @@ Partial Public Class frmFIStudents
                         ' so "A" (65) becomes character 190. Applying XOR 255 twice returns the
                         ' original.
                         For c = 1 To Len(sFields)
-                            Mid$(sValues, c, 1) = Chr$(Asc(Mid$(sFields, c, 1)) Xor 255)
+                            Mid$(sValues, c, 1) = Chr(Asc(Mid$(sFields, c, 1)) Xor 255)
                         Next
                         sFields = ""
                         Call encode_password(sValues, sFields, e2)

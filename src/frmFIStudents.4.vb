@@ -9,7 +9,7 @@ Partial Public Class frmFIStudents
     ''' items with a trailing "|" each, so Maths and Art become "Maths|Art|", and an empty list is
     ''' stored as "".
     ''' </summary>
-    Private Sub lstFavsubs13_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub lstFavsubs13_Click(sender As System.Object, e As System.EventArgs) Handles lstFavsubs13.Click
         Dim i As Integer
         Dim sData As String
         Dim Wda As WDABase
@@ -47,7 +47,7 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub lstFavsubs14_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub lstFavsubs14_Click(sender As System.Object, e As System.EventArgs) Handles lstFavsubs14.Click
         Dim i As Integer
         Dim sData As String
         Dim Wda As WDABase
@@ -77,7 +77,7 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub lstBestsubs13_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub lstBestsubs13_Click(sender As System.Object, e As System.EventArgs) Handles lstBestsubs13.Click
         Dim i As Integer
         Dim sData As String
         Dim Wda As WDABase
@@ -106,7 +106,7 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub lstBestsubs14_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub lstBestsubs14_Click(sender As System.Object, e As System.EventArgs) Handles lstBestsubs14.Click
         Dim i As Integer
         Dim sData As String
         Dim Wda As WDABase
@@ -139,11 +139,11 @@ Partial Public Class frmFIStudents
     ''' sDatain is one snapshot shared by every edit box and by the appointment grid. It holds the
     ''' text on entry so leaving an unchanged box causes no save.
     ''' </summary>
-    Private Sub txtQualities13_GotFocus(sender As Object, e As System.EventArgs)
+    Private Sub txtQualities13_GotFocus(sender As Object, e As System.EventArgs) Handles txtQualities13.GotFocus
         sDatain = txtQualities13.Text
     End Sub
 
-    Private Sub txtQualities13_LostFocus(sender As Object, e As System.EventArgs)
+    Private Sub txtQualities13_LostFocus(sender As Object, e As System.EventArgs) Handles txtQualities13.LostFocus
         Dim Wda As WDABase
         ' The text is compared exactly, so any edit, including spacing changes, triggers a save.
         If Not (txtQualities13.Text = sDatain) Then
@@ -157,11 +157,11 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub txtQualities14_GotFocus(sender As Object, e As System.EventArgs)
+    Private Sub txtQualities14_GotFocus(sender As Object, e As System.EventArgs) Handles txtQualities14.GotFocus
         sDatain = txtQualities14.Text
     End Sub
 
-    Private Sub txtQualities14_LostFocus(sender As Object, e As System.EventArgs)
+    Private Sub txtQualities14_LostFocus(sender As Object, e As System.EventArgs) Handles txtQualities14.LostFocus
         Dim Wda As WDABase
         If Not (txtQualities14.Text = sDatain) Then
             If Not (Trim(txtFamilyname.Text) = "") Then
@@ -174,7 +174,7 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub lstValues13_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub lstValues13_Click(sender As System.Object, e As System.EventArgs) Handles lstValues13.Click
         Dim i As Integer
         Dim sData As String
         Dim Wda As WDABase
@@ -203,7 +203,7 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub lstValues14_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub lstValues14_Click(sender As System.Object, e As System.EventArgs) Handles lstValues14.Click
         Dim i As Integer
         Dim sData As String
         Dim Wda As WDABase
@@ -232,7 +232,7 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub lstSkills14_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub lstSkills14_Click(sender As System.Object, e As System.EventArgs) Handles lstSkills14.Click
         Dim i As Integer
         Dim sData As String
         Dim Wda As WDABase
@@ -261,11 +261,11 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub txtIdeas13_GotFocus(sender As Object, e As System.EventArgs)
+    Private Sub txtIdeas13_GotFocus(sender As Object, e As System.EventArgs) Handles txtIdeas13.GotFocus
         sDatain = txtIdeas13.Text
     End Sub
 
-    Private Sub txtIdeas13_LostFocus(sender As Object, e As System.EventArgs)
+    Private Sub txtIdeas13_LostFocus(sender As Object, e As System.EventArgs) Handles txtIdeas13.LostFocus
         Dim Wda As WDABase
         If Not (txtIdeas13.Text = sDatain) Then
             If Not (Trim(txtFamilyname.Text) = "") Then
@@ -278,11 +278,11 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub txtIdeas14_GotFocus(sender As Object, e As System.EventArgs)
+    Private Sub txtIdeas14_GotFocus(sender As Object, e As System.EventArgs) Handles txtIdeas14.GotFocus
         sDatain = txtIdeas14.Text
     End Sub
 
-    Private Sub txtIdeas14_LostFocus(sender As Object, e As System.EventArgs)
+    Private Sub txtIdeas14_LostFocus(sender As Object, e As System.EventArgs) Handles txtIdeas14.LostFocus
         Dim Wda As WDABase
         If Not (txtIdeas14.Text = sDatain) Then
             If Not (Trim(txtFamilyname.Text) = "") Then
@@ -495,7 +495,7 @@ Partial Public Class frmFIStudents
 #End Region
 
 
-    Private Sub cmdEmail_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdEmail_Click(sender As System.Object, e As System.EventArgs) Handles cmdEmail.Click
         ' A blank address does nothing. Otherwise a mailto link is handed to the browser control,
         ' which passes it to the system's mail handler.
         If Not (txtEmail.Text = "") Then
@@ -582,7 +582,7 @@ Partial Public Class frmFIStudents
 
     End Sub
 
-    Private Sub vsfApps_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs)
+    Private Sub vsfApps_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles vsfApps.MouseDown
         Dim irow As Integer
         Dim iCol As Integer
         Dim WDA As WDABase
@@ -620,7 +620,7 @@ Partial Public Class frmFIStudents
 #Region "Students tab"
 
 
-    Private Sub vsfStudents_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs)
+    Private Sub vsfStudents_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles vsfStudents.MouseClick
         Dim ir As Integer
         Dim ic As Integer
 

@@ -125,7 +125,7 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub cmdYear8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdYear8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdYear8.Click
         display8()
     End Sub
 End Class

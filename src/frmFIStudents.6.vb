@@ -37,7 +37,7 @@ Partial Public Class frmFIStudents
     ''' Serialises the goal grid and saves it only if the text differs from the cached value in
     ''' sDetails(95).
     ''' </summary>
-    Private Sub grdGoals10_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub grdGoals10_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdGoals10.Leave
         Dim iCount As Integer
         Dim sTemp As String = ""
         With grdGoals10
@@ -73,7 +73,7 @@ Partial Public Class frmFIStudents
     ''' <summary>
     ''' Same as the Goals10 handler, but for sDetails(86) and the Goals9 field.
     ''' </summary>
-    Private Sub grdGoals9_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub grdGoals9_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdGoals9.Leave
         Dim iCount As Integer
         Dim sTemp As String = ""
         With grdGoals9
@@ -98,7 +98,7 @@ Partial Public Class frmFIStudents
     ''' <summary>
     ''' Same as the Goals10 handler, but for sDetails(77) and the Goals8 field.
     ''' </summary>
-    Private Sub grdGoals8_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub grdGoals8_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdGoals8.Leave
         Dim iCount As Integer
         Dim sTemp As String = ""
         With grdGoals8
@@ -123,7 +123,7 @@ Partial Public Class frmFIStudents
     ''' <summary>
     ''' Same as the Goals10 handler, but for sDetails(68) and the Goals7 field.
     ''' </summary>
-    Private Sub grdGoals7_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub grdGoals7_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdGoals7.Leave
         Dim iCount As Integer
         Dim sTemp As String = ""
         With grdGoals7
@@ -145,7 +145,7 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub cmdAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAdd.Click
         ' Focus goes to the family name because most handlers here refuse to save while it is
         ' blank.
         clear_student()
@@ -278,7 +278,7 @@ Partial Public Class frmFIStudents
         grdEmployments.Rows += 15
     End Sub
 
-    Private Sub grdAchievements_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub grdAchievements_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdAchievements.Leave
         Dim iCount As Integer
         Dim sTemp As String = ""
         With grdAchievements
@@ -298,7 +298,7 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub grdEmployments_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub grdEmployments_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdEmployments.Leave
         Dim iCount As Integer
         Dim sTemp As String = ""
         With grdEmployments
@@ -318,11 +318,11 @@ Partial Public Class frmFIStudents
     End Sub
 
 
-    Private Sub txtDateleft_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtDateleft_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDateleft.GotFocus
         sdatain = txtDateleft.Text
     End Sub
 
-    Private Sub txtDateleft_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtDateleft_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDateleft.LostFocus
         ' Saves only when the text changed since focus arrived. check_date then rewrites the box
         ' and the cached value.
         If sdatain <> txtDateleft.Text Then
@@ -339,7 +339,7 @@ Partial Public Class frmFIStudents
     ''' Saves the chosen destination. A value not in the list can be added to the shared
     ''' Destinations default first.
     ''' </summary>
-    Private Sub cmbDestination_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmbDestination_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbDestination.LostFocus
         Dim i As Integer
         Dim iAnswer As Integer
         Dim bFound As Boolean
@@ -388,11 +388,11 @@ Partial Public Class frmFIStudents
     End Sub
 
 
-    Private Sub rtbcontact_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rtbcontact_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles rtbContact.GotFocus
         sdatain = rtbContact.Text
     End Sub
 
-    Private Sub rtbContact_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rtbContact_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles rtbContact.LostFocus
         ' A contact edit is cached in sDetails(182) before the family-name check. It is saved only
         ' when a family name exists.
         If sdatain <> rtbContact.Text Then
@@ -408,7 +408,7 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub cmdAdddestinations_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdAdddestinations_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAdddestinations.Click
         frmFIPopup.sPurpose = "Destinations"
         frmFIPopup.sList = get_default("Destinations")
         frmFIPopup.setup()
@@ -443,7 +443,7 @@ Partial Public Class frmFIStudents
     ''' <summary>
     ''' Opens the selection dialog with the current values and copies its final list back.
     ''' </summary>
-    Private Sub lstValues11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lstValues11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstValues11.Click
         Dim sList As String
         Dim i As Integer
         Dim WDAB As WDABase
@@ -476,42 +476,42 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub txtDest7_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtDest7_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDest7.GotFocus
         sdatain = txtDest7.Text
     End Sub
 
-    Private Sub txtDest8_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtDest8_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDest8.GotFocus
         sdatain = txtDest8.Text
     End Sub
 
-    Private Sub txtDest9_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtDest9_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDest9.GotFocus
         sdatain = txtDest9.Text
     End Sub
 
-    Private Sub txtDest10_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtDest10_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDest10.GotFocus
         sdatain = txtDest10.Text
     End Sub
 
-    Private Sub txtDest11_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtDest11_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDest11.GotFocus
         sdatain = txtDest11.Text
     End Sub
 
-    Private Sub txtDest12_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtDest12_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtdest12.GotFocus
         sdatain = txtdest12.Text
     End Sub
 
-    Private Sub txtDest13_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtDest13_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDest13.GotFocus
         sdatain = txtDest13.Text
     End Sub
 
-    Private Sub txtDest14_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtDest14_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDest14.GotFocus
         sdatain = txtDest14.Text
     End Sub
 
     ''' <summary>
     ''' Dest7 to Dest13 use sDetails(41) to (47); Dest14 uses sDetails(200).
     ''' </summary>
-    Private Sub txtDest7_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtDest7_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDest7.LostFocus
         If sdatain <> txtDest7.Text Then
             sDetails(41) = txtDest7.Text
             Dim WDAB As New WDABase
@@ -521,7 +521,7 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub txtDest8_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtDest8_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDest8.LostFocus
         If sdatain <> txtDest8.Text Then
             sDetails(42) = txtDest8.Text
             Dim WDAB As New WDABase
@@ -531,7 +531,7 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub txtDest9_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtDest9_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDest9.LostFocus
         If sdatain <> txtDest9.Text Then
             sDetails(43) = txtDest9.Text
             Dim WDAB As New WDABase
@@ -541,7 +541,7 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub txtDest10_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtDest10_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDest10.LostFocus
         If sdatain <> txtDest10.Text Then
             sDetails(44) = txtDest10.Text
             Dim WDAB As New WDABase
@@ -551,7 +551,7 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub txtDest11_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtDest11_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDest11.LostFocus
         If sdatain <> txtDest11.Text Then
             sDetails(45) = txtDest11.Text
             Dim WDAB As New WDABase
@@ -561,7 +561,7 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub txtDest12_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtDest12_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtdest12.LostFocus
         If sdatain <> txtdest12.Text Then
             sDetails(46) = txtdest12.Text
             Dim WDAB As New WDABase
@@ -571,7 +571,7 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub txtDest13_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtDest13_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDest13.LostFocus
         If sdatain <> txtDest13.Text Then
             sDetails(47) = txtDest13.Text
             Dim WDAB As New WDABase
@@ -581,7 +581,7 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub txtDest14_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtDest14_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDest14.LostFocus
         If sdatain <> txtDest14.Text Then
             sDetails(200) = txtDest14.Text
             Dim WDAB As New WDABase
@@ -591,7 +591,7 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub Button8_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button8_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
 
         ' Printing is refused when the site name starts with the demonstration prefix.
         If sLeft(sSitename, 22) = "Selbetor Demonstration" Then

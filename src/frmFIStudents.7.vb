@@ -24,7 +24,7 @@ Partial Public Class frmFIStudents
     Dim sStudentname As String
     Dim iStudent_MUSAC_update As Integer
 
-    Private Sub cmdStandards_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdStandards_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdStandards.Click
         clear_buttons()
         cmdStandards.BackColor = Color.FromArgb(&HFF0069FF)
         cmdStandards.ForeColor = Color.White

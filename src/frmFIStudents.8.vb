@@ -8,7 +8,7 @@ Partial Public Class frmFIStudents
     Friend WithEvents rtbGeneralNotes As System.Windows.Forms.RichTextBox
     Friend WithEvents cpd1 As C1.C1PrintDocument.C1PrintDocument
 
-    Private Sub cmdMUSACUpdate_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmdMUSACUpdate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdMUSACUpdate.Click
         If lStudentrec = 0 Then
             MsgBox("No student selected")
             Exit Sub
@@ -75,11 +75,11 @@ Partial Public Class frmFIStudents
         display_student()
     End Sub
 
-    Private Sub lstSkills7_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lstSkills7_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstSkills7.SelectedIndexChanged
 
     End Sub
 
-    Private Sub cmdDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmdDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdDelete.Click
         'This routine deletes a student rec if selected
         Dim iResult As Integer
         Dim oData As WDABase
@@ -103,7 +103,7 @@ Partial Public Class frmFIStudents
         End If
     End Sub
 
-    Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button3.Click
         'this appends the date to the general notes
         If bCommenting Then
             If rtbGeneralNotes.Text <> "" Then
@@ -119,7 +119,7 @@ Partial Public Class frmFIStudents
 
     End Sub
 
-    Private Sub cmdEmailelse_Click1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdEmailelse_Click1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdEmailelse.Click
         frmFISendemail.cmbMailto.Text = ""
         frmFISendemail.txtSubject.Text = "Careers notes from " & sSitename
         ' Two CR LF pairs leave a blank line between the heading and the notes.
@@ -132,7 +132,7 @@ Partial Public Class frmFIStudents
         Button7.Text = "Session Notes"
     End Sub
 
-    Private Sub cmdPrintStandards_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmdPrintStandards_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdPrintStandards.Click
         ' A site name starting with the 22-character demonstration prefix blocks printing before
         ' any document work.
         If sLeft(sSitename, 22) = "Selbetor Demonstration" Then
