@@ -48,7 +48,7 @@ Public Class frmFIEmployers
         txtWebsite.Text = ""
         txtNotes.Text = ""
 
-        lEmployerID = 0
+        lEmpid = 0
 
         setting = False
 

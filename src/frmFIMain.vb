@@ -18,6 +18,12 @@ Public Class frmFIMain
         MenuStrip1.Items.Add(New ToolStripMenuItem("Students", Nothing, Sub() frmFIStudents.Show()))
         MenuStrip1.Items.Add(New ToolStripMenuItem("Diary", Nothing, Sub() frmFISchedule.Show()))
         MenuStrip1.Items.Add(New ToolStripMenuItem("Reports", Nothing, Sub() frmFIPrints.Show()))
+        MenuStrip1.Items.Add(New ToolStripMenuItem("Employers", Nothing, Sub() frmFIEmployers.Show()))
+        MenuStrip1.Items.Add(New ToolStripMenuItem("Search", Nothing, Sub()
+                                                                          frmFISearch.ShowDialog()
+                                                                          If frmFISearch.lRecid > 0 Then frmFIStudents.open_student(frmFISearch.lRecid)
+                                                                      End Sub))
+        MenuStrip1.Items.Add(New ToolStripMenuItem("Calendar", Nothing, Sub() frmFICalendar.Show()))
         Me.Controls.Add(Panel1)
         Me.Controls.Add(MenuStrip1)
         Me.MainMenuStrip = MenuStrip1

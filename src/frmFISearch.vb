@@ -207,6 +207,12 @@ Public Class frmFISearch
 
     End Sub
 
+    Private Sub frmFISearch_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
+        ' Under Mono, hiding a modal form ends ShowDialog but leaves the other forms disabled;
+        ' ending it through DialogResult enables them again.
+        If Not Me.Visible And Me.Modal Then Me.DialogResult = DialogResult.Cancel
+    End Sub
+
     Private Sub optName1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optName1.CheckedChanged
         If Not bSetting Then
             ' The choice is saved and the list redrawn with the other name at once.

@@ -134,9 +134,8 @@ Partial Public Class frmFIStudents
                                         iCount = 1
                                     Case 3
                                         iCount = 14
-                                        ' Val keeps only the leading number, so "00123x" becomes
-                                        ' "123". This is the value matched against [NSID].
-                                        sID = Trim(Val(sLeft(sLine, iPos2 - 1)).ToString)
+                                        ' The NSID as saved in slot 14, matched against [NSID].
+                                        sID = Trim(sLeft(sLine, iPos2 - 1))
                                     Case 4
                                         iCount = 0
                                     Case 5

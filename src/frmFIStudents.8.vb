@@ -34,7 +34,7 @@ Partial Public Class frmFIStudents
 
         sDetails(15) = retrievexMUSAC(710, 1, lStudentno)
         sDetails(16) = retrievexMUSAC(711, 1, lStudentno)
-        sDetails(17) = retrievexMUSAC(786, 1, lStudentno)
+        sDetails(17) = retrievexMUSAC(720, 1, lStudentno)
         sDetails(18) = retrievexMUSAC(7, 1, lStudentno)
         sDetails(19) = retrievexMUSAC(8, 1, lStudentno)
         sDetails(20) = retrievexMUSAC(9, 1, lStudentno)

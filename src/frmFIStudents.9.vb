@@ -1653,4 +1653,19 @@ Partial Public Class frmFIStudents
 
 #End Region
 
+    ''' <summary>
+    ''' Shows the form with the student chosen in frmFISearch.
+    ''' </summary>
+    Friend Sub open_student(ByVal lRec As Long)
+        Dim i As Integer
+        Me.Show()
+        For i = 1 To vsfStudents.Rows - 1
+            If Val(vsfStudents.Cell(i, 0).Text) = lRec Then
+                iStudentrow = i
+                action_this_student(i)
+                Exit For
+            End If
+        Next
+    End Sub
+
 End Class

@@ -184,9 +184,17 @@ Namespace Global.FlexCell
             Dim last As DataGridViewColumn = Nothing
             For Each c As DataGridViewColumn In dgv.Columns
                 If c.Visible Then last = c
-                If c.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill Then c.AutoSizeMode = DataGridViewAutoSizeColumnMode.None
+                If c.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill Then
+                    c.AutoSizeMode = DataGridViewAutoSizeColumnMode.None
+                    c.MinimumWidth = 5
+                    If c.Tag IsNot Nothing Then c.Width = CInt(c.Tag)
+                End If
             Next
-            If bExtend AndAlso last IsNot Nothing Then last.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
+            ' The last column takes the rest of the grid's width, but not less than the width set for it.
+            If bExtend AndAlso last IsNot Nothing Then
+                If last.Tag IsNot Nothing Then last.MinimumWidth = CInt(last.Tag)
+                last.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
+            End If
         End Sub
 
         ' Puts rows 1 and on in ascending text order of one column; row 0 stays where it is and
@@ -329,7 +337,10 @@ Namespace Global.FlexCell
             Set(value As Integer)
                 col.AutoSizeMode = DataGridViewAutoSizeColumnMode.None
                 col.Visible = value > 0
-                If value > 0 Then col.Width = value
+                If value > 0 Then
+                    col.Width = value
+                    col.Tag = value
+                End If
                 g.Arrange()
             End Set
         End Property
