@@ -42,6 +42,7 @@ Public Class frmFIMain
 
     Private Sub select_database(ByVal sFile As String)
         dbname = sFile
+        If frmFIStudents IsNot Nothing Then frmFIStudents.Close()
         Me.Text = "Careers - " & sUsername & " - " & Path.GetFileName(sFile)
     End Sub
 End Class
