@@ -63,10 +63,10 @@ Function sOput(ByVal lCol As Integer) As String 'will be return for all legal re
                     Case 100 + 99 'age
                         s = "" & a_RS.Rows(0).Item(9)
                         If IsDate(s) Then
-                            ' DateDiff counts calendar years crossed, not birthdays passed, so
-                            ' before the birthday the age is one too high. A value that is not a
-                            ' date gives 0.
+                            ' DateDiff counts calendar years crossed, so one is taken off before
+                            ' this year's birthday. A value that is not a date gives 0.
                             i = DateDiff(DateInterval.Year, CDate(s), Today)
+                            If Format(CDate(s), "MMdd") > Format(Today, "MMdd") Then i = i - 1
                         Else
                             i = 0
                         End If

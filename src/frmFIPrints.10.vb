@@ -26,9 +26,9 @@ Partial Public Class frmFIPrints
             If sf = 0 Then sf = 1
             ' Column 7 at 0 or blank opens as portrait; any other number opens as landscape.
             If Val(grdDocs.Cell(frow, 7).Text) = 0 Then
-                optPortrait.Checked = True
+                optPortrait2.Checked = True
             Else
-                optLandscape.Checked = True
+                optLandscape2.Checked = True
             End If
             ' Any value other than "Employer", blank included, opens as a student document.
             If grdDocs.Cell(frow, 2).Text = "Employer" Then
@@ -54,10 +54,13 @@ Partial Public Class frmFIPrints
 
     Private Sub rtbDoc_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles rtbDoc.Leave
         ' iDocrow is -1 when no row is selected, as after clear_doc; the editor text is then
-        ' written nowhere.
+        ' written nowhere. Otherwise it is saved, with what was typed after the last placeholder.
         If iDocrow > -1 Then
-            grdDocs.Cell(iDocrow, 4).Text = rtbDoc.Rtf
-
+            grdDocs.Cell(iDocrow, 3).Text = rtbDoc.Rtf
+            load_docdetails()
+            Dim wdaDoc As New WDABase
+            wdaDoc.save_document(lDocrec, "[Contents]")
+            wdaDoc.Dispose()
         End If
 
     End Sub
@@ -122,13 +125,10 @@ Partial Public Class frmFIPrints
             Dim frow As Integer = grdData.MouseRow()
 
             If frow > 0 Then
-                ' Focus moves to rtbDoc first because SendKeys types into whichever control has
-                ' focus.
                 rtbDoc.Focus()
-                ' SendKeys treats braces and parentheses as special keys, so each one is wrapped
-                ' in braces to be typed as itself. For code 101 this types "{Spec.col(101)} " with
-                ' a trailing space.
-                SendKeys.Send("{{}Spec.col{(}" & grdData.Cell(frow, 0).Text.ToString & "{)}{}} ")
+                ' The placeholder goes in at the caret at once, so the save below holds it. For
+                ' code 101 this puts "{Spec.col(101)} " with a trailing space.
+                rtbDoc.SelectedText = "{Spec.col(" & grdData.Cell(frow, 0).Text.ToString & ")} "
                 ' Column 3 is the RTF that grdDocs_Click loads back into the editor.
                 grdDocs.Cell(iDocrow, 3).Text = rtbDoc.Rtf
                 load_docdetails()
@@ -148,8 +148,8 @@ Partial Public Class frmFIPrints
             If frow > 0 Then
                 rtbDoc.Focus()
                 ' Same scheme as the field placeholders, but it uses Spec.table. For code 107 this
-                ' types "{Spec.table(107)} ".
-                SendKeys.Send("{{}Spec.table{(}" & grdTables.Cell(frow, 0).Text.ToString & "{)}{}} ")
+                ' puts "{Spec.table(107)} ".
+                rtbDoc.SelectedText = "{Spec.table(" & grdTables.Cell(frow, 0).Text.ToString & ")} "
                 grdDocs.Cell(iDocrow, 3).Text = rtbDoc.Rtf
                 load_docdetails()
                 Dim wdaDoc As New WDABase

@@ -137,6 +137,8 @@ Partial Public Class frmFIPrints
                         ElseIf Me.optFormat2.Checked = True Then
                             Me.grdAnalysis.Cell(l, 5).Text = "" & datrow(2).ToString & Me.grdAnalysis.Cell(l, 0).Text
                             Me.grdAnalysis.Cell(l, 2).Text = "" & datrow(3).ToString
+                            ' column 2 shows the class: the year, which the section is of, goes in 4
+                            Me.grdAnalysis.Cell(l, 4).Text = "" & datrow(2).ToString
                         Else
                             Me.grdAnalysis.Cell(l, 5).Text = ""
                             Me.grdAnalysis.Cell(l, 2).Text = "" & datrow(3).ToString
@@ -167,6 +169,8 @@ Partial Public Class frmFIPrints
                         End If
                     End If
                 Next iL
+                ' Only the l rows filled are sorted and printed.
+                grd.Rows = l + 1
             End If
             da.Dispose()
 
@@ -193,7 +197,7 @@ Partial Public Class frmFIPrints
                 Me.cpd1.PageHeader.Height = 0.5
                 Me.cpd1.PageFooter.Height = 0.5
                 Me.cpd1.PageHeader.RenderText.Style.TextAlignHorz = AlignHorzEnum.Left
-                Me.cpd1.PageHeader.RenderText.Text = sSitename & "        Entry codes and passwords"
+                Me.cpd1.PageHeader.RenderText.Text = sSitename & "        Student destinations"
                 Me.cpd1.PageFooter.RenderText.Style.TextAlignHorz = AlignHorzEnum.Left
                 Me.cpd1.PageFooter.RenderText.Style.TextAlignVert = AlignVertEnum.Center
 
@@ -244,7 +248,7 @@ Partial Public Class frmFIPrints
                             If Me.optFormat1.Checked = True Or Me.optFormat4.Checked = True Then
                                 If Me.grdAnalysis.Cell(iL, 2).Text = s_yeargroup Then bFound = True
                             ElseIf Me.optFormat2.Checked = True Then
-                                If Me.grdAnalysis.Cell(iL, 2).Text = s_yeargroup Then bFound = True
+                                If Me.grdAnalysis.Cell(iL, 4).Text = s_yeargroup Then bFound = True
                             Else
                                 bFound = True
                             End If
@@ -520,6 +524,8 @@ Partial Public Class frmFIPrints
                         End If
                     End If
                 Next iL
+                ' Only the l rows filled are sorted and printed.
+                grd.Rows = l + 1
             End If
             da.Dispose()
 

@@ -39,7 +39,8 @@ Partial Public Class frmFIPrints
             FileOpen(iFexport, sExportfilename, OpenMode.Output, OpenAccess.Write, OpenShare.Shared)
         End If
 
-        '*** Calculate current page's printable width ***
+        '*** Calculate current page's printable width, in the orientation chosen ***
+        cpd1.PageSettings.Landscape = optLandscape.Checked
         lPagewidth = (cpd1.PageSettings.PrintableArea.Width - cpd1.PageSettings.Margins.Left - cpd1.PageSettings.Margins.Right)
 
         lTotal = 0
@@ -91,8 +92,9 @@ Partial Public Class frmFIPrints
         bStarted = False
         bRowOK = False
 
-        ' Only slots 0 to 10 are cleared. print_kid adds the value for grid column i+1 into slot
-        ' i.
+        ' A slot for each column of the list, at least the 11 cleared here and in print_year.
+        ' print_kid adds the value for grid column i+1 into slot i.
+        ReDim sTotals(Math.Max(10, grdList.Cols))
         For i = 0 To 10
             sTotals(i) = 0
         Next

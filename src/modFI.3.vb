@@ -142,12 +142,13 @@ Partial Module modFI
                 s2 = Replace(s2, "\f" + CStr(i), "\f" + CStr(ReferenceTable(i)))
             Next i
 
-            Join = s1 & s2
+            ' s2 goes inside s1's closing brace.
+            Join = Left(s1, InStrRev(s1, "}") - 1) & s2 & "}"
 
         End If
 
     End Function
-    Public Function TableToArray(ByVal Src As String, ByVal n As Integer, ByVal Arr() As String) As Long
+    Public Function TableToArray(ByVal Src As String, ByRef n As Integer, ByRef Arr() As String) As Long
 
         '--------------------------------------------------------------------
         '
