@@ -675,7 +675,7 @@ Namespace Global.C1.Win.C1PrintPreview
             If PrinterSettings.InstalledPrinters.Count = 0 Then
                 MessageBox.Show("No printer is installed.", "Print")
             Else
-                _doc.Print(True)
+                _doc.Print(False)
             End If
         End Sub
 
