@@ -884,7 +884,7 @@ Public Class WDABase
                         oValues.Add("" & sDetails(166))
                     Case "[Yr14opts]"
                         q = q & stofield & " = ?,"
-                        oValues.Add("" & sDetails(190))
+                        oValues.Add("" & sDetails(160))
                     Case "[Mailto]"
                         q = q & stofield & " = ?,"
                         oValues.Add(choppit(sDetails(25), 60))
@@ -950,7 +950,7 @@ Public Class WDABase
                         oValues.Add(choppit(sDetails(178), 10))
                     Case "[Destination]"
                         q = q & stofield & " = ?,"
-                        oValues.Add(choppit(sDetails(179), 50))
+                        oValues.Add(choppit(sDetails(179), 100))
                     Case "[Achievements]"
                         q = q & stofield & " = ?,"
                         oValues.Add("" & sDetails(180))

@@ -73,8 +73,9 @@ Public Class frmFIPopup
                 save_the_entries()
             End If
         End If
-        ' Hidden, not closed, so the caller can still read sList afterwards.
-        Me.Hide()
+        ' Ending the dialog hides it without disposing it, so the caller can still read sList
+        ' afterwards (under Mono a Hide would leave the calling form disabled).
+        Me.DialogResult = DialogResult.Cancel
     End Sub
 
     Private Sub lstItems_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lstItems.MouseDown

@@ -740,6 +740,15 @@ Partial Class frmFIStudents
         OptionsYear(Me.Panel16, Me.Label65, Me.cmdImp12opts, Me.grd12opts, "Year 12", 0, 2)
         OptionsYear(Me.Panel17, Me.Label66, Me.cmdImp13opts, Me.grd13opts, "Year 13", 1, 2)
         OptionsYear(Me.Panel12, Me.Label61, Me.cmdImp14opts, Me.grd14opts, "Year 14", 2, 2)
+        ' Copy button 10k heads the k-th grid, years 10 to 14, and copies in the year before's.
+        Dim pCopy() As Panel = {Me.Panel14, Me.Panel15, Me.Panel16, Me.Panel17, Me.Panel12}
+        Dim bCopy() As Button = {Me.cmdCopyx102, Me.cmdCopyx103, Me.cmdCopyx104, Me.cmdCopyx105, Me.cmdCopyx106}
+        For i = 0 To 4
+            bCopy(i).Text = "Copy year " & (i + 9).ToString
+            bCopy(i).Width = 100
+            bCopy(i).Dock = DockStyle.Right
+            pCopy(i).Controls.Add(bCopy(i))
+        Next
 
         '
         'General notes
@@ -819,16 +828,6 @@ Partial Class frmFIStudents
         Me.grdLitNum.Rows = 3
         Me.TableLayoutPanel5.Controls.Add(Me.grdLitNum, 0, 2)
         Caption(Me.Panel22, "Credits summary", 6, 10, , Me.Label127)
-        ' Nothing in the code gives the copy buttons a job, so they stay out of sight.
-        Put(Me.cmdCopyx102, Me.Panel22, 200, 4, 60, 26)
-        Put(Me.cmdCopyx103, Me.Panel22, 264, 4, 60, 26)
-        Put(Me.cmdCopyx104, Me.Panel22, 328, 4, 60, 26)
-        Put(Me.cmdCopyx105, Me.Panel22, 392, 4, 60, 26)
-        Put(Me.cmdCopyx106, Me.Panel22, 456, 4, 60, 26)
-        For Each b As System.Windows.Forms.Button In New System.Windows.Forms.Button() {Me.cmdCopyx102, Me.cmdCopyx103, Me.cmdCopyx104, Me.cmdCopyx105, Me.cmdCopyx106}
-            b.Text = "Copy"
-            b.Visible = False
-        Next
 
         '
         'Work: employments, Star and Gateway

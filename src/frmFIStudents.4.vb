@@ -524,7 +524,7 @@ Partial Public Class frmFIStudents
             WDA.OpenConnection()
 
             ' Rows come back in appointment date order, so the grid lists them oldest first.
-            WDA.SQL = "Select * from [Appointments] where [Student_ID] = " & lStudentrec & " Order by [Appointment_date]"
+            WDA.SQL = "Select * from [Appointments] where [Student_ID] = " & lStudentrec & " Order by Format([Appointment_date],'yyyyMMdd')"
             WDA.InitialiseCommand()
             WDA.InitialiseDataAdapter()
             oDs = New DataTable

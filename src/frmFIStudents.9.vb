@@ -187,13 +187,13 @@ Partial Public Class frmFIStudents
         setup_sub_achievements()
         setup_employments()
         setup_vsfapps()
+        display_other_pages()
         vsfAll.Rows = 1
         bLoading = False
     End Sub
 
     ''' <summary>
     ''' Reads student lStudentrec into sDetails, in the slots save_student writes from, and shows it.
-    ''' [Yr14opts] is not read: slot 190 is [Docphone]'s.
     ''' </summary>
     Private Sub display_student()
         Dim wda As New WDABase
@@ -273,6 +273,7 @@ Partial Public Class frmFIStudents
         sDetails(164) = "" & oRow("Yr11opts")
         sDetails(165) = "" & oRow("Yr12opts")
         sDetails(166) = "" & oRow("Yr13opts")
+        sDetails(160) = "" & oRow("Yr14opts")
         sDetails(167) = "" & oRow("CG1Name")
         sDetails(168) = "" & oRow("CG1Add1")
         sDetails(169) = "" & oRow("CG1Add2")
@@ -373,6 +374,7 @@ Partial Public Class frmFIStudents
         display_sub_achievements()
         display_employments()
         display_appointments()
+        display_other_pages()
     End Sub
 
 #End Region

@@ -205,7 +205,7 @@ Partial Module modFI
                     iTimes = iTimes + 1
                     If iTimes = 3 Then
                         sPart2 = sLeft(sPart1, iValue - 1)
-                        If InStr(sPart2, " ") > 0 Then sPart2 = sLeft(sPart2, InStr(sPart2, " "))
+                        If InStr(sPart2, " ") > 0 Then sPart2 = sLeft(sPart2, InStr(sPart2, " ") - 1)
                         sPart2 = "|" & sPart2 & "|"
 
                     ElseIf iTimes = 5 Then
@@ -307,7 +307,7 @@ Partial Module modFI
             Else
                 If (iMale(5) + iMale(7)) > 3 Then
                     If iRequest = 197 Then calculate_literacy_and_numeracy = "Passed"
-                    iTimes = iTimes + iMale(7) - 4
+                    iTimes = iTimes + iMale(5) - 4
                 End If
             End If
             If iMale(6) > 3 Then

@@ -235,6 +235,13 @@ Namespace Global.FlexCell
             RaiseEvent Load(Me, EventArgs.Empty)
         End Sub
 
+        ' FlexCell's grid holds the focus itself, so it loses the focus when the focus leaves it;
+        ' here the focus is on the DataGridView inside.
+        Protected Overrides Sub OnLeave(e As EventArgs)
+            MyBase.OnLeave(e)
+            OnLostFocus(e)
+        End Sub
+
         ' Ends the user's typing in a cell, so the cell's Text holds what was typed.
         Private Sub Commit()
             If dgv.IsCurrentCellInEditMode Then dgv.EndEdit()
