@@ -105,6 +105,9 @@ Partial Public Class frmFIStudents
 
     Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button3.Click
         'this appends the date to the general notes
+        ' The click takes the focus from the notes box, whose LostFocus clears bCommenting: the
+        ' focus goes back first, so the stamp lands there and is saved when the box is left.
+        rtbGeneralNotes.Focus()
         If bCommenting Then
             If rtbGeneralNotes.Text <> "" Then
                 ' Existing notes get a line break before the date; empty notes get the date

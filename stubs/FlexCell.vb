@@ -273,8 +273,11 @@ Namespace Global.FlexCell
             If Not bFocusRect Then parts = parts And Not DataGridViewPaintParts.Focus
             Dim wrap As Boolean = e.CellStyle.WrapMode = DataGridViewTriState.True AndAlso Not dgv(e.ColumnIndex, e.RowIndex).IsInEditMode
             If wrap Then parts = parts And Not DataGridViewPaintParts.ContentForeground
-            If parts = e.PaintParts Then Return
+            Dim bImage As Boolean = dgv(e.ColumnIndex, e.RowIndex).Tag IsNot Nothing
+            If parts = e.PaintParts AndAlso Not bImage Then Return
             e.Paint(e.ClipBounds, parts)
+            ' A cell given an image by SetImage shows a small red mark in place of the picture.
+            If bImage Then e.Graphics.FillEllipse(Brushes.Red, e.CellBounds.X + 3, e.CellBounds.Y + (e.CellBounds.Height - 9) \ 2, 9, 9)
             If wrap Then
                 Dim fore As Color = If((e.State And DataGridViewElementStates.Selected) <> 0, e.CellStyle.SelectionForeColor, e.CellStyle.ForeColor)
                 Dim flags As TextFormatFlags = TextFormatFlags.WordBreak Or TextFormatFlags.VerticalCenter Or
@@ -321,9 +324,10 @@ Namespace Global.FlexCell
             End Set
         End Property
 
-        ' The grid holds no images, so a key names none; "" takes the cell's image away.
+        ' The grid holds no images: a cell given a key shows a small mark; "" takes it away.
         Public Sub SetImage(key As String)
             c.Tag = If(key = "", Nothing, key)
+            If c.DataGridView IsNot Nothing Then c.DataGridView.InvalidateCell(c)
         End Sub
     End Class
 

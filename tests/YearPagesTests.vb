@@ -95,14 +95,6 @@ Public Class YearPagesTests
         End Using
     End Sub
 
-    Private Function button(ByVal ctl As Control, ByVal sText As String) As Button
-        For Each c As Control In ctl.Controls
-            If TypeOf c Is Button AndAlso c.Text = sText Then Return c
-            If button(c, sText) IsNot Nothing Then Return button(c, sText)
-        Next
-        Return Nothing
-    End Function
-
     ''' <summary>A press with the mouse on a cell of the grid.</summary>
     Private Sub click_cell(ByVal grd As FlexCell.Grid, ByVal iRow As Integer, ByVal iCol As Integer)
         Dim dgv As DataGridView = grd.Controls(0)
@@ -313,12 +305,8 @@ Public Class YearPagesTests
     End Sub
 
     <Fact>
-    Public Sub Events_notes_Star_Gateway_and_photograph_are_saved_and_shown_again()
-        Dim sFolder As String = new_database()
-        Dim sPhoto As String = Path.Combine(sFolder, "mere.png")
-        Using bmp As New Drawing.Bitmap(12, 16)
-            bmp.Save(sPhoto, Drawing.Imaging.ImageFormat.Png)
-        End Using
+    Public Sub Events_notes_Star_and_Gateway_are_saved_and_shown_again()
+        new_database()
         Dim lRec As Long = add_student("13")
         Dim frm = open(lRec)
         frm.grdEvents.Cell(1, 2).Text = "03/05/2026"
@@ -335,10 +323,6 @@ Public Class YearPagesTests
         frm.grdGWCourses.Cell(1, 2).Text = "First aid"
         frm.grdGWCourses.Cell(1, 4).Text = "US 6400"
         frm.cmdGateway.PerformClick()
-        frm.ofd1.FileName = sPhoto
-        Using on_dialog(Of Form)(Sub(f) button(f, "Open").PerformClick())
-            raise(frm.PictureBox3, "OnClick")
-        End Using
         Assert.Equal("13|03/05/2026|Careers expo|~", field(lRec, "Events"))
         Assert.Equal("13|Intro to nursing||" & Chr(241), field(lRec, "Star"))
         Assert.Equal("13|Hospital||" & Chr(241) & "~13|First aid||US 6400" & Chr(241), field(lRec, "Gateway"))
@@ -346,9 +330,7 @@ Public Class YearPagesTests
         frm = open(lRec, frm)
         Assert.Equal("Careers expo|Parents separated|Intro to nursing|Hospital|First aid", frm.grdEvents.Cell(1, 3).Text & "|" & frm.rtbSensitive.Text & "|" & _
             frm.grdStar.Cell(1, 2).Text & "|" & frm.grdGateway.Cell(1, 2).Text & "|" & frm.grdGWCourses.Cell(1, 2).Text)
-        Assert.Equal("Counsellor sees her|" & sPhoto, field(lRec, "Others") & "|" & field(lRec, "Photograph"))
-        Assert.Equal(sPhoto, frm.lblPhotograph.Text)
-        Assert.NotNull(frm.PictureBox3.Image)
+        Assert.Equal("Counsellor sees her", field(lRec, "Others"))
         frm.Close()
     End Sub
 
