@@ -84,17 +84,6 @@ Public Class FormsTests
         frm.Close()
     End Sub
 
-    ''' <summary>What typing into a box does: it gets the focus, takes the text, loses the focus.</summary>
-    Private Sub type_in(ByVal txt As TextBox, ByVal sText As String)
-        raise(txt, "OnGotFocus")
-        txt.Text = sText
-        raise(txt, "OnLostFocus")
-    End Sub
-
-    Private Sub raise(ByVal ctl As Control, ByVal sOn As String)
-        GetType(Control).GetMethod(sOn, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {EventArgs.Empty})
-    End Sub
-
     ''' <summary>A press and a click with the mouse on a cell of the grid.</summary>
     Private Sub click_cell(ByVal grd As FlexCell.Grid, ByVal iRow As Integer, ByVal iCol As Integer)
         Dim dgv As DataGridView = grd.Controls(0)

@@ -67,6 +67,17 @@ Public Module TestDb
         Return sText
     End Function
 
+    Public Sub raise(ByVal ctl As System.Windows.Forms.Control, ByVal sOn As String, Optional ByVal e As EventArgs = Nothing)
+        GetType(System.Windows.Forms.Control).GetMethod(sOn, System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance).Invoke(ctl, {If(e, EventArgs.Empty)})
+    End Sub
+
+    ''' <summary>What typing into a box does: it gets the focus, takes the text, loses the focus.</summary>
+    Public Sub type_in(ByVal ctl As System.Windows.Forms.Control, ByVal sText As String)
+        raise(ctl, "OnGotFocus")
+        ctl.Text = sText
+        raise(ctl, "OnLostFocus")
+    End Sub
+
     Public Function rows(ByVal sSql As String) As DataTable
         Dim wda As New WDABase
         Dim dt As New DataTable

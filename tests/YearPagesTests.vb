@@ -47,17 +47,6 @@ Public Class YearPagesTests
         Return sText
     End Function
 
-    Private Sub raise(ByVal ctl As Control, ByVal sOn As String, Optional ByVal e As EventArgs = Nothing)
-        GetType(Control).GetMethod(sOn, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {If(e, EventArgs.Empty)})
-    End Sub
-
-    ''' <summary>What typing into a box does: it gets the focus, takes the text, loses the focus.</summary>
-    Private Sub type_in(ByVal ctl As Control, ByVal sText As String)
-        raise(ctl, "OnGotFocus")
-        ctl.Text = sText
-        raise(ctl, "OnLostFocus")
-    End Sub
-
     ''' <summary>Runs answer on the next modal dialog of type T that the code opens.</summary>
     Private Function on_dialog(Of T As Form)(ByVal answer As Action(Of T)) As Timer
         Dim tmr As New Timer With {.Interval = 100}
