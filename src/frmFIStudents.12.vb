@@ -666,10 +666,7 @@ Partial Public Class frmFIStudents
     ''' "|"-separated fields each closed by sEnd, then 15 blank rows for new ones.
     ''' </summary>
     Private Sub fill_records(ByVal grd As FlexCell.Grid, ByVal sHeads() As String, ByVal sData As String, ByVal sEnd As String)
-        Dim iFirst As Integer
-        Dim iCount As Integer
         Dim iCol As Integer
-        Dim sTemp As String
         With grd
             .Range(0, 0, .Rows - 1, .Cols - 1).ClearAll()
             .Cols = sHeads.Length + 1
@@ -680,6 +677,20 @@ Partial Public Class frmFIStudents
                 If iCol > 1 Then .Column(iCol).Width = 120
             Next iCol
             .ExtendLastCol = True
+        End With
+        add_records(grd, sData, sEnd)
+    End Sub
+
+    ''' <summary>
+    ''' Fills the laid-out grd from sData, records of "|"-separated fields each closed by sEnd, one
+    ''' row each from row 1, then 15 blank rows for new ones.
+    ''' </summary>
+    Private Sub add_records(ByVal grd As FlexCell.Grid, ByVal sData As String, ByVal sEnd As String)
+        Dim iFirst As Integer
+        Dim iCount As Integer
+        Dim iCol As Integer
+        Dim sTemp As String
+        With grd
             .Rows = 1
             iFirst = InStr(sData, sEnd)
             Do While iFirst > 0

@@ -456,10 +456,6 @@ Partial Public Class frmFIStudents
     ''' each closed by Chr(241), the form grdGoals7_Leave saves, then 15 blank rows for new goals.
     ''' </summary>
     Private Sub fill_goals(ByVal grdGoals As FlexCell.Grid, ByVal sData As String)
-        Dim iFirst As Integer
-        Dim iCount As Integer
-        Dim iCol As Integer
-        Dim sTemp As String
         With grdGoals
             .Range(0, 0, .Rows - 1, .Cols - 1).ClearAll()
             .Cols = 6
@@ -478,24 +474,8 @@ Partial Public Class frmFIStudents
             .Column(3).Alignment = FlexCell.AlignmentEnum.CenterCenter
             .Column(4).Alignment = FlexCell.AlignmentEnum.CenterCenter
             .ExtendLastCol = True
-            .Rows = 1
-            iFirst = InStr(sData, Chr(241))
-            Do While iFirst > 0
-                .Rows += 1
-                sTemp = sLeft(sData, iFirst - 1) & "|"
-                sData = sRight(sData, Len(sData) - iFirst)
-                iCol = 0
-                iCount = InStr(sTemp, "|")
-                Do While iCount > 0 And iCol < 5
-                    iCol += 1
-                    .Cell(.Rows - 1, iCol).Text = sLeft(sTemp, iCount - 1)
-                    sTemp = sRight(sTemp, Len(sTemp) - iCount)
-                    iCount = InStr(sTemp, "|")
-                Loop
-                iFirst = InStr(sData, Chr(241))
-            Loop
-            .Rows += 15
         End With
+        add_records(grdGoals, sData, Chr(241))
     End Sub
 
     ''' <summary>
