@@ -44,10 +44,8 @@ Public Class frmFIChangeddata
 
     End Sub
 
-    ''' <summary>
-    ''' Leaves sDothis as it was, so any earlier value remains.
-    ''' </summary>
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        sDothis = ""
         Me.DialogResult = DialogResult.Cancel
         Me.Hide()
 

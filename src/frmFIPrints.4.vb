@@ -150,15 +150,16 @@ Partial Public Class frmFIPrints
                                     Me.grdAnalysis.Cell(Me.grdAnalysis.Rows - 1, iYrLevel).Text = (Val(Me.grdAnalysis.Cell(Me.grdAnalysis.Rows - 1, iYrLevel).Text) + 1).ToString
                                 Else
                                     ' Each student adds 1 to the gender cell and the T cell of its
-                                    ' year group, in both the purpose row and the Totals row. It
-                                    ' also adds 1 to the overall gender and T columns 25 to 27 of
-                                    ' the purpose row.
+                                    ' year group, and to the overall gender and T columns 25 to 27,
+                                    ' in both the purpose row and the Totals row.
                                     Me.grdAnalysis.Cell(iRow, iYrLevel + iColumn).Text = (Val(Me.grdAnalysis.Cell(iRow, iYrLevel + iColumn).Text) + 1).ToString
                                     Me.grdAnalysis.Cell(iRow, iYrLevel + 2).Text = (Val(Me.grdAnalysis.Cell(iRow, iYrLevel + 2).Text) + 1).ToString
                                     Me.grdAnalysis.Cell(Me.grdAnalysis.Rows - 1, iYrLevel + iColumn).Text = (Val(Me.grdAnalysis.Cell(Me.grdAnalysis.Rows - 1, iYrLevel + iColumn).Text) + 1).ToString
                                     Me.grdAnalysis.Cell(Me.grdAnalysis.Rows - 1, iYrLevel + 2).Text = (Val(Me.grdAnalysis.Cell(Me.grdAnalysis.Rows - 1, iYrLevel + 2).Text) + 1).ToString
                                     Me.grdAnalysis.Cell(iRow, 25 + iColumn).Text = (Val(Me.grdAnalysis.Cell(iRow, 25 + iColumn).Text) + 1).ToString
                                     Me.grdAnalysis.Cell(iRow, 27).Text = (Val(Me.grdAnalysis.Cell(iRow, 27).Text) + 1).ToString
+                                    Me.grdAnalysis.Cell(Me.grdAnalysis.Rows - 1, 25 + iColumn).Text = (Val(Me.grdAnalysis.Cell(Me.grdAnalysis.Rows - 1, 25 + iColumn).Text) + 1).ToString
+                                    Me.grdAnalysis.Cell(Me.grdAnalysis.Rows - 1, 27).Text = (Val(Me.grdAnalysis.Cell(Me.grdAnalysis.Rows - 1, 27).Text) + 1).ToString
                                 End If
                             End If
                         End If

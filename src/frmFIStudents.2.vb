@@ -304,6 +304,8 @@ Partial Public Class frmFIStudents
                 lstUpdate.Visible = False
             Else
                 MsgBox("The selbetor.csv file from Kamar cannot be found in the current directory.")
+                ' No file was read, so there is no leavers step.
+                iUpdate = 0
             End If
         Else
             'Begining of Musac

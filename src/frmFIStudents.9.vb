@@ -798,8 +798,8 @@ Partial Public Class frmFIStudents
                 Next
             End If
         ElseIf lStudentrec > 0 Then
-            MsgBox("No Family Name specified")
             txtFamilyname.Text = sDetails(2)
+            MsgBox("No Family Name specified")
         End If
     End Sub
 

@@ -64,6 +64,8 @@ Namespace Global.FlexCell
             End Get
             Set(value As Integer)
                 Commit()
+                ' Mono's grid keeps a current cell that the new size leaves out, and fails on it later.
+                If dgv.CurrentCellAddress.Y >= value Then dgv.CurrentCell = Nothing
                 dgv.RowCount = value
                 If value > 0 Then
                     With dgv.Rows(0)
@@ -81,6 +83,7 @@ Namespace Global.FlexCell
             End Get
             Set(value As Integer)
                 Commit()
+                If dgv.CurrentCellAddress.X >= value Then dgv.CurrentCell = Nothing
                 dgv.ColumnCount = value
                 For Each c As DataGridViewColumn In dgv.Columns
                     c.SortMode = DataGridViewColumnSortMode.NotSortable

@@ -167,6 +167,14 @@ Public Class ImportTests
     End Sub
 
     <Fact>
+    Public Sub Kamar_without_its_file_says_so_and_offers_no_leavers()
+        new_database()
+        add_student("Baker", "1002", "1002002", "07 111 0000")
+        import(System.Windows.Forms.DialogResult.Cancel, True)
+        Assert.Equal("MessageBoxForm|", sAnswered)
+    End Sub
+
+    <Fact>
     Public Sub Kamar_finds_a_student_by_the_NSID_as_written()
         ' The same text updates the student; the same number written otherwise is another student.
         new_database()

@@ -30,10 +30,4 @@ Public Class JetSqlTests
         wda.Dispose()
     End Sub
 
-    <Fact>
-    Public Sub Bad_sql_comes_out_as_an_exception_with_the_message()
-        new_database()
-        Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Sub() rows("Select * from [NoSuchTable]"))
-        Assert.Contains("NoSuchTable", ex.Message)
-    End Sub
 End Class

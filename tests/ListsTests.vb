@@ -90,8 +90,11 @@ Public Class ListsTests
     Private Sub click_row(ByVal grd As FlexCell.Grid, ByVal sText As String)
         For r As Integer = 1 To grd.Rows - 1
             If grd.Cell(r, 1).Text = sText Then
-                GetType(FlexCell.Grid).GetField("iMouseRow", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(grd, r)
-                GetType(System.Windows.Forms.Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grd, New Object() {EventArgs.Empty})
+                Dim dgv As System.Windows.Forms.DataGridView = grd.Controls(0)
+                dgv.FirstDisplayedScrollingRowIndex = r
+                Dim rct As Drawing.Rectangle = dgv.GetCellDisplayRectangle(1, r, True)
+                GetType(System.Windows.Forms.DataGridView).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dgv, {New System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 1, rct.X + 2, rct.Y + 2, 0)})
+                raise(dgv, "OnClick")
                 Exit Sub
             End If
         Next
@@ -257,6 +260,10 @@ Public Class ListsTests
         school()
         Dim frm = reports()
         frm.cmdDocdesign.PerformClick()
+        ' A field clicked before there is a document is refused, and stays the grid's current cell.
+        Dim tmr = answer_dialogs(System.Windows.Forms.DialogResult.OK)
+        click_row(frm.grdData, "Class")
+        tmr.Dispose()
         frm.cmdNewdoc.PerformClick()
         frm.txtTitle.Text = "Careers letter"
         frm.rtbDoc.SelectedText = "Dear "

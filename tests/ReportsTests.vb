@@ -161,7 +161,7 @@ Public Class ReportsTests
         ' Years 7 to 14 in threes from column 1 (M, F, T), then the totals M, F, T from 25.
         Assert.Equal(cells(28, "8=1", "9=1", "10=1", "12=1", "25=1", "26=1", "27=2"), row_of(frm.cpd1, 0, "Initial interview", 28))
         Assert.Equal(cells(28, "7=1", "9=1", "11=1", "12=1", "25=1", "26=1", "27=2"), row_of(frm.cpd1, 0, "Course advice", 28))
-        Assert.Equal(cells(24, "7=1", "8=1", "9=2", "10=1", "11=1", "12=2"), row_of(frm.cpd1, 0, "Totals", 24))
+        Assert.Equal(cells(28, "7=1", "8=1", "9=2", "10=1", "11=1", "12=2", "25=2", "26=2", "27=4"), row_of(frm.cpd1, 0, "Totals", 28))
     End Sub
 
     <Fact>

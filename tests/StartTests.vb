@@ -39,6 +39,16 @@ Public Class StartTests
         wda.OpenConnection()
         wda.Command.ExecuteNonQuery()
         wda.Dispose()
+        ' A student whose password box was left empty has the empty text encoded.
+        encode_password("", sCode, bBad)
+        wda = New WDABase
+        wda.SQL = "INSERT INTO [Students] ([Logon],[Password]) VALUES ('jones',?)"
+        wda.InitialiseCommand()
+        wda.Command.Parameters.AddWithValue("a", sCode)
+        wda.OpenConnection()
+        wda.Command.ExecuteNonQuery()
+        wda.Dispose()
+        Assert.False(sign_in("jones", ""))
         Assert.False(sign_in("smith", "1234"))
         Assert.True(sign_in("smith", "4321"))
         Assert.True(bFIStudent)

@@ -7,6 +7,7 @@ Public Class StudentsTests
     Implements IDisposable
     Private ReadOnly sSeen As New List(Of String) 'the messages of the boxes answered
     Private oAnswer As DialogResult = DialogResult.OK
+    Private bClear As Boolean = True 'the changed-data notice answered with Clear, else with Exit
     Private ReadOnly tmr As New Timer With {.Interval = 100}
 
     Public Sub New()
@@ -24,13 +25,15 @@ Public Class StudentsTests
     End Sub
 
     ''' <summary>Answers each modal box: a message box with oAnswer (its text kept in sSeen), the
-    ''' changed-data notice with its Delete button, the email box by sending to a counsellor.</summary>
+    ''' changed-data notice with its Clear or Exit button, the email box by sending to a counsellor.</summary>
     Private Sub answer(ByVal sender As Object, ByVal e As EventArgs)
         For i As Integer = Application.OpenForms.Count - 1 To 0 Step -1
             Dim frm As Form = Application.OpenForms(i)
             If Not frm.Modal Then Continue For
             If TypeOf frm Is frmFIChangeddata Then
-                CType(frm, frmFIChangeddata).Button1.PerformClick()
+                With CType(frm, frmFIChangeddata)
+                    If bClear Then .Button1.PerformClick() Else .Button2.PerformClick()
+                End With
             ElseIf TypeOf frm Is frmFISendemail Then
                 Dim frmSend As frmFISendemail = CType(frm, frmFISendemail)
                 If frmSend.cmbMailto.Text = "" Then
@@ -183,6 +186,20 @@ Public Class StudentsTests
     End Sub
 
     <Fact>
+    Public Sub Emptied_family_name_comes_back_and_the_next_box_keeps_its_text()
+        add_student("Brown", "Anna", "10")
+        Dim frm = students()
+        click_cell(frm.vsfStudents, 1, 2)
+        frm.txtFamilyname.Focus()
+        frm.txtFamilyname.Text = ""
+        frm.txtFirstnames.Focus()
+        Assert.Equal({"No Family Name specified"}, sSeen)
+        frm.Button7.Focus()
+        Assert.Equal("Brown|Anna", frm.txtFamilyname.Text & "|" & frm.txtFirstnames.Text)
+        Assert.Equal("Brown|Anna", String.Join("|", rows("Select [Family name],[First names] from [Students]").Rows(0).ItemArray))
+    End Sub
+
+    <Fact>
     Public Sub Edits_and_a_confirmed_delete_show_after_reopening()
         add_student("Brown", "Anna", "10", "Home phone", "07 111 1111")
         add_student("Davis", "Cara", "12")
@@ -280,15 +297,18 @@ Public Class StudentsTests
     End Sub
 
     <Fact>
-    Public Sub Changed_data_shows_in_the_list_and_Delete_clears_it()
-        add_student("Brown", "Anna", "10")
+    Public Sub Changed_data_shows_in_the_list_and_only_Clear_clears_it()
+        add_student("Brown", "Anna", "10", "Changed data", "New email anna@example.nz")
         add_student("Clark", "Ben", "11", "Changed data", "New phone 555 1234")
         Dim frm = students()
         Assert.Equal(Color.FromArgb(255, 0, 0), cell_colour(frm.vsfStudents, 2, 1))
-        Assert.NotEqual(Color.FromArgb(255, 0, 0), cell_colour(frm.vsfStudents, 1, 1))
         click_cell(frm.vsfStudents, 2, 1)
         Assert.Equal("", rows("Select [Changed data] from [Students] where [Family name] = 'Clark'").Rows(0)(0))
         Assert.NotEqual(Color.FromArgb(255, 0, 0), cell_colour(frm.vsfStudents, 2, 1))
+        bClear = False
+        click_cell(frm.vsfStudents, 1, 1)
+        Assert.Equal("New email anna@example.nz", rows("Select [Changed data] from [Students] where [Family name] = 'Brown'").Rows(0)(0))
+        Assert.Equal(Color.FromArgb(255, 0, 0), cell_colour(frm.vsfStudents, 1, 1))
     End Sub
 
     <Fact>

@@ -10,13 +10,20 @@ Public Module TestDb
         Return sFolder
     End Function
 
+    ''' <summary>The type names of the boxes that answer_dialogs answered, each followed by "|".</summary>
+    Public sAnswered As String
+
     ''' <summary>Answers each modal box (MsgBox and dialogs) that opens while the test runs.</summary>
     Public Function answer_dialogs(ByVal oAnswer As System.Windows.Forms.DialogResult) As System.Windows.Forms.Timer
         Dim tmr As New System.Windows.Forms.Timer With {.Interval = 200}
+        sAnswered = ""
         AddHandler tmr.Tick, Sub()
                                  Dim oForms = System.Windows.Forms.Application.OpenForms
                                  For i As Integer = oForms.Count - 1 To 0 Step -1
-                                     If oForms(i).Modal Then oForms(i).DialogResult = oAnswer
+                                     If oForms(i).Modal Then
+                                         sAnswered &= oForms(i).GetType.Name & "|"
+                                         oForms(i).DialogResult = oAnswer
+                                     End If
                                  Next
                              End Sub
         tmr.Start()
