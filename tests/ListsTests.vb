@@ -101,25 +101,15 @@ Public Class ListsTests
         Throw New ArgumentException(sText)
     End Sub
 
-    ''' <summary>Names sFile in the save dialog and answers No to any question.</summary>
-    Private Function answer_save(ByVal frm As frmFIPrints, ByVal sFile As String) As System.Windows.Forms.Timer
-        Dim tmr As New System.Windows.Forms.Timer With {.Interval = 200}
-        AddHandler tmr.Tick, Sub()
-                                 Dim oForms = System.Windows.Forms.Application.OpenForms
-                                 For i As Integer = oForms.Count - 1 To 0 Step -1
-                                     If oForms(i).Modal Then
-                                         If oForms(i).GetType.Name = "DialogForm" Then
-                                             frm.sfg1.FileName = sFile
-                                             oForms(i).DialogResult = System.Windows.Forms.DialogResult.OK
-                                         Else
-                                             oForms(i).DialogResult = System.Windows.Forms.DialogResult.No
-                                         End If
-                                     End If
-                                 Next
-                             End Sub
-        tmr.Start()
-        Return tmr
-    End Function
+    ''' <summary>What the form does once its save dialog names sFile: the export routine writes
+    ''' there, with No to any question. The dialog itself is left out: under Xvfb it can miss a
+    ''' test's answer and wait for ever.</summary>
+    Private Sub export_to(ByVal frm As frmFIPrints, ByVal sFile As String, ByVal sRoutine As String, ByVal ParamArray oArgs() As Object)
+        GetType(frmFIPrints).GetField("sExportfilename", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm, sFile)
+        Dim tmr = answer_dialogs(System.Windows.Forms.DialogResult.No)
+        GetType(frmFIPrints).GetMethod(sRoutine, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, oArgs)
+        tmr.Dispose()
+    End Sub
 
     <Fact>
     Public Sub Entry_codes_list_a_class_or_a_group_a_page_with_decoded_passwords()
@@ -249,9 +239,7 @@ Public Class ListsTests
         frm.optBy_class.Checked = True
         frm.lstClass.SelectedItems.Add("10B")
         frm.lstClass.SelectedItems.Add("11A")
-        Dim tmr = answer_save(frm, sFile)
-        frm.cmd2csv.PerformClick()
-        tmr.Dispose()
+        export_to(frm, sFile, "generate_UDList", 1)
         Assert.Equal("Brown,12 Main St  Hillside" & vbCrLf & "Duke," & vbCrLf, File.ReadAllText(sFile))
     End Sub
 
@@ -313,9 +301,7 @@ Public Class ListsTests
         frm.cmdExport.PerformClick()
         frm.optYearlevels.Checked = True
         frm.lstPrintGroup.SelectedItems.Add("10")
-        Dim tmr = answer_save(frm, sFile)
-        frm.Button7.PerformClick()
-        tmr.Dispose()
+        export_to(frm, sFile, "export_details")
         Dim sText As String = File.ReadAllText(sFile)
         Assert.Contains("Student : Aroha Ngata" & vbCrLf & "Year level : 10" & vbCrLf & "Class : 10A" & vbCrLf & "Group : Kauri" & vbCrLf, sText)
         Assert.Contains("Year 10" & vbCrLf & "Interests : Sport Music " & vbCrLf & "Achievements : " & vbCrLf & "   Date 03/03/2024" & vbCrLf & "   Achievement Sports captain" & vbCrLf, sText)
