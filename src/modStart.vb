@@ -84,7 +84,7 @@ Module modStart
         wda1.FillDataTable(dt)
         wda1.Dispose()
         For Each dr As DataRow In dt.Rows
-            If decode_password("" & dr("Password")) <> "" AndAlso decode_password("" & dr("Password")) = sPass Then
+            If sPass <> "" AndAlso decode_password("" & dr("Password")) = sPass Then
                 sLogon = sName
                 sUsername = dr("First names") & " " & dr("Family name")
                 sAppuser = sUsername

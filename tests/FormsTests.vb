@@ -85,15 +85,6 @@ Public Class FormsTests
     End Sub
 
     ''' <summary>A press and a click with the mouse on a cell of the grid.</summary>
-    Private Sub click_cell(ByVal grd As FlexCell.Grid, ByVal iRow As Integer, ByVal iCol As Integer)
-        Dim dgv As DataGridView = grd.Controls(0)
-        dgv.FirstDisplayedScrollingColumnIndex = iCol
-        Dim rct As Drawing.Rectangle = dgv.GetCellDisplayRectangle(iCol, iRow, True)
-        Dim e As New MouseEventArgs(MouseButtons.Left, 1, rct.X + 2, rct.Y + 2, 0)
-        GetType(DataGridView).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dgv, {e})
-        raise(dgv, "OnClick")
-    End Sub
-
     ''' <summary>Clicks the buttons named, one by one, on the dialogs that the code opens next.</summary>
     Private Sub answer(ByVal ParamArray sButtons() As String)
         Dim i As Integer = 0

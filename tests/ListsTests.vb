@@ -90,11 +90,7 @@ Public Class ListsTests
     Private Sub click_row(ByVal grd As FlexCell.Grid, ByVal sText As String)
         For r As Integer = 1 To grd.Rows - 1
             If grd.Cell(r, 1).Text = sText Then
-                Dim dgv As System.Windows.Forms.DataGridView = grd.Controls(0)
-                dgv.FirstDisplayedScrollingRowIndex = r
-                Dim rct As Drawing.Rectangle = dgv.GetCellDisplayRectangle(1, r, True)
-                GetType(System.Windows.Forms.DataGridView).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dgv, {New System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 1, rct.X + 2, rct.Y + 2, 0)})
-                raise(dgv, "OnClick")
+                click_cell(grd, r, 1)
                 Exit Sub
             End If
         Next

@@ -28,26 +28,18 @@ Public Class StartTests
         new_database()
         Dim sCode As String = ""
         Dim bBad As Boolean
-        encode_password("4321", sCode, bBad)
-        Dim wda As New WDABase
-        wda.SQL = "INSERT INTO [Students] ([Family name],[First names],[Logon],[Password]) VALUES (?,?,?,?)"
-        wda.InitialiseCommand()
-        wda.Command.Parameters.AddWithValue("a", "Smith")
-        wda.Command.Parameters.AddWithValue("b", "Ann")
-        wda.Command.Parameters.AddWithValue("c", "smith")
-        wda.Command.Parameters.AddWithValue("d", sCode)
-        wda.OpenConnection()
-        wda.Command.ExecuteNonQuery()
-        wda.Dispose()
-        ' A student whose password box was left empty has the empty text encoded.
-        encode_password("", sCode, bBad)
-        wda = New WDABase
-        wda.SQL = "INSERT INTO [Students] ([Logon],[Password]) VALUES ('jones',?)"
-        wda.InitialiseCommand()
-        wda.Command.Parameters.AddWithValue("a", sCode)
-        wda.OpenConnection()
-        wda.Command.ExecuteNonQuery()
-        wda.Dispose()
+        ' jones's password box was left empty, so the empty text is stored encoded.
+        For Each sStudent() As String In {New String() {"smith", "4321"}, New String() {"jones", ""}}
+            encode_password(sStudent(1), sCode, bBad)
+            Dim wda As New WDABase
+            wda.SQL = "INSERT INTO [Students] ([Family name],[First names],[Logon],[Password]) VALUES ('Smith','Ann',?,?)"
+            wda.InitialiseCommand()
+            wda.Command.Parameters.AddWithValue("a", sStudent(0))
+            wda.Command.Parameters.AddWithValue("b", sCode)
+            wda.OpenConnection()
+            wda.Command.ExecuteNonQuery()
+            wda.Dispose()
+        Next
         Assert.False(sign_in("jones", ""))
         Assert.False(sign_in("smith", "1234"))
         Assert.True(sign_in("smith", "4321"))

@@ -78,6 +78,16 @@ Public Module TestDb
         GetType(System.Windows.Forms.Control).GetMethod(sOn, System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance).Invoke(ctl, {If(e, EventArgs.Empty)})
     End Sub
 
+    ''' <summary>A mouse press and click on a grid's cell, scrolled into view, through the grid's own events.</summary>
+    Public Sub click_cell(ByVal grd As FlexCell.Grid, ByVal iRow As Integer, ByVal iCol As Integer)
+        Dim dgv As System.Windows.Forms.DataGridView = grd.Controls(0)
+        dgv.FirstDisplayedScrollingRowIndex = iRow
+        dgv.FirstDisplayedScrollingColumnIndex = iCol
+        Dim rct As System.Drawing.Rectangle = dgv.GetCellDisplayRectangle(iCol, iRow, True)
+        GetType(System.Windows.Forms.DataGridView).GetMethod("OnMouseDown", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance).Invoke(dgv, {New System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 1, rct.X + 2, rct.Y + 2, 0)})
+        raise(dgv, "OnClick")
+    End Sub
+
     ''' <summary>What typing into a box does: it gets the focus, takes the text, loses the focus.</summary>
     Public Sub type_in(ByVal ctl As System.Windows.Forms.Control, ByVal sText As String)
         raise(ctl, "OnGotFocus")
