@@ -119,8 +119,8 @@ Partial Public Class frmFIPrints
                                 ' anywhere.
                                 If tableApp.Rows.Count > 0 Then
                                     sYear = CType(tableApp.Rows(0)(0), String) ' yearlevel
-                                    sGender = CType(tableApp.Rows(0)(1), String) 'gender 
-                                    sEthnicity = get_ethnicity(CType(tableApp.Rows(0)(2), String))
+                                    sGender = "" & tableApp.Rows(0)(1) 'gender 
+                                    sEthnicity = get_ethnicity("" & tableApp.Rows(0)(2))
                                     ' Year levels 7 to 14 land on grid rows 2 to 9, matching the
                                     ' row labels set above. Row 10 holds the totals.
                                     iYear = CInt(Val(sYear) - 5)

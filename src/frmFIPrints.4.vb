@@ -108,8 +108,8 @@ Partial Public Class frmFIPrints
                                     oWDA1.FillDataTable(oDataTable1)
                                     If oDataTable1.Rows.Count > 0 Then
                                         sTmp2 = oDataTable1.Rows(0).Item(0)
-                                        Dim sTmp3 As String = oDataTable1.Rows(0).Item(1)
-                                        sEthnicity = get_ethnicity(oDataTable1.Rows(0).Item(2))
+                                        Dim sTmp3 As String = "" & oDataTable1.Rows(0).Item(1)
+                                        sEthnicity = get_ethnicity("" & oDataTable1.Rows(0).Item(2))
                                         ' Each year maps to the first column of its M/F/T group,
                                         ' at 1 + 3 × (year − 7). For example, Year 10 gives 10, so
                                         ' its cells are 10 (M), 11 (F) and 12 (T).

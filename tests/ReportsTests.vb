@@ -113,12 +113,14 @@ Public Class ReportsTests
         wda.Dispose()
         save_default("Purposes", "Initial interview|Course advice|")
         Dim lIDs() As Long = {add_student("Ngata", "9", "F", "Maori"), add_student("Brown", "9", "M", "European"),
-                              add_student("Li", "10", "M", "Asian"), add_student("Duke", "10", "F", "European")}
+                              add_student("Li", "10", "M", "Asian"), add_student("Duke", "10", "F", "European"),
+                              add_student("Kahu", "10", Nothing, Nothing)}
         add_appointment("05/02/2024", "Administrator", lIDs(0), "Initial interview")
         add_appointment("12/02/2024", "Administrator", lIDs(1), "Course advice")
         add_appointment("20/02/2024", "Jane Smith", lIDs(2), "Initial interview")
         add_appointment("04/03/2024", "Jane Smith", lIDs(3), "Course advice")
         add_appointment("25/03/2024", "Jane Smith", lIDs(1), "Initial interview")
+        add_appointment("01/03/2024", "Jane Smith", lIDs(4), "Course advice")
     End Sub
 
     <Fact>
@@ -136,14 +138,15 @@ Public Class ReportsTests
         frm.cmdPrintAnalyses.PerformClick()
         Assert.Contains("All advisors between 10/02/2024 and 20/03/2024", page_text(frm.cpd1, 0))
         Assert.Equal(tally("EM") & "|", row_of(frm.cpd1, 0, "Year 9", 19))
-        Assert.Equal(tally("EF", "AM") & "|", row_of(frm.cpd1, 0, "Year10", 19))
-        Assert.Equal(tally("EM", "EF", "AM") & "|", row_of(frm.cpd1, 0, "Totals", 19))
+        ' Kahu, with no gender or ethnicity, counts as Other and F.
+        Assert.Equal(tally("EF", "AM", "OF") & "|", row_of(frm.cpd1, 0, "Year10", 19))
+        Assert.Equal(tally("EM", "EF", "AM", "OF") & "|", row_of(frm.cpd1, 0, "Totals", 19))
         frm.cmdPredesignedanalyses.PerformClick()
         Assert.Equal("Jane Smith", frm.cmbUsers.Items(2))
         frm.cmbUsers.SelectedIndex = 2
         frm.cmdPrintAnalyses.PerformClick()
         tmr.Dispose()
-        Assert.Equal(tally("EF", "AM") & "|", row_of(frm.cpd1, 0, "Totals", 19))
+        Assert.Equal(tally("EF", "AM", "OF") & "|", row_of(frm.cpd1, 0, "Totals", 19))
     End Sub
 
     <Fact>
@@ -160,8 +163,8 @@ Public Class ReportsTests
         Assert.DoesNotContain("Analysis of student entries", page_text(frm.cpd1, 0))
         ' Years 7 to 14 in threes from column 1 (M, F, T), then the totals M, F, T from 25.
         Assert.Equal(cells(28, "8=1", "9=1", "10=1", "12=1", "25=1", "26=1", "27=2"), row_of(frm.cpd1, 0, "Initial interview", 28))
-        Assert.Equal(cells(28, "7=1", "9=1", "11=1", "12=1", "25=1", "26=1", "27=2"), row_of(frm.cpd1, 0, "Course advice", 28))
-        Assert.Equal(cells(28, "7=1", "8=1", "9=2", "10=1", "11=1", "12=2", "25=2", "26=2", "27=4"), row_of(frm.cpd1, 0, "Totals", 28))
+        Assert.Equal(cells(28, "7=1", "9=1", "11=2", "12=2", "25=1", "26=2", "27=3"), row_of(frm.cpd1, 0, "Course advice", 28))
+        Assert.Equal(cells(28, "7=1", "8=1", "9=2", "10=1", "11=2", "12=3", "25=2", "26=3", "27=5"), row_of(frm.cpd1, 0, "Totals", 28))
     End Sub
 
     <Fact>
