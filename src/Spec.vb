@@ -107,19 +107,19 @@ Function sOput(ByVal lCol As Integer) As String 'will be return for all legal re
                                 lCol = 0
                         End Select
                         Select Case lCol
-                            Case 31, 40, 49, 58, 67, 76, 85, 94
+                            Case 31, 40, 49, 58, 67, 76, 85, 131
                                 sT = sT & " Interests :"
-                            Case 32, 41, 50, 59, 68, 77, 86, 95
+                            Case 32, 41, 50, 59, 68, 77, 86, 132
                                 sT = sT & " Skills :"
-                            Case 33, 42, 51, 60, 69, 78, 87, 96
+                            Case 33, 42, 51, 60, 69, 78, 87, 133
                                 sT = sT & " Favourite subjects :"
-                            Case 34, 43, 52, 61, 70, 79, 88, 97
+                            Case 34, 43, 52, 61, 70, 79, 88, 134
                                 sT = sT & " Best subjects :"
-                            Case 35, 44, 53, 62, 71, 80, 89, 98
+                            Case 35, 44, 53, 62, 71, 80, 89, 135
                                 sT = sT & " Qualities :"
-                            Case 36, 45, 54, 63, 72, 81, 90, 99
+                            Case 36, 45, 54, 63, 72, 81, 90, 136
                                 sT = sT & " Values :"
-                            Case 39, 48, 57, 66, 75, 84, 93, 102
+                            Case 39, 48, 57, 66, 75, 84, 93, 139
                                 sT = sT & " Destination :"
                         End Select
                         s = "" & a_RS.Rows(0).Item(lCol)
@@ -148,9 +148,9 @@ Function sOput(ByVal lCol As Integer) As String 'will be return for all legal re
                 s = "" & a_RS.Rows(0).Item(lCol - 500)
                 sOput = s
             End If
-            a_RS.Dispose()
-            adoTemp.Dispose()
         End If
+        a_RS.Dispose()
+        adoTemp.Dispose()
     ElseIf lCol > 400 And lCol < 499 Then
 
         Dim adoTemp As WDABase

@@ -199,6 +199,7 @@ Public Class WDABase
             CloseConnection()
 
         Catch
+            CloseConnection()
             MsgBox("For some reason it was not possible to delete this student")
 
         End Try
@@ -1268,6 +1269,7 @@ Public Class WDABase
             CloseConnection()
 
         Catch
+            CloseConnection()
             MsgBox("An error occured in trying to delete this appointment")
 
         End Try

@@ -243,8 +243,8 @@ Partial Module modFI
 
 
     Public Sub add_to_audit(ByVal sDate As String, ByVal sTime As String, ByVal sPerson As String, ByVal sRecord As String, ByVal sComment As String)
+        Dim wda As New WDABase
         Try
-            Dim wda As New WDABase
             wda.OpenConnection()
             wda.SQL = "INSERT INTO [Audit_Trail] ([Entry_date],[Entry_time],[Student],[Student_ID],[Change]) VALUES ('" & twinapostrophes(sDate) & "','" & twinapostrophes(sTime) & "','" & twinapostrophes(sPerson) & "','" & twinapostrophes(sRecord) & "','" & twinapostrophes(sComment) & "')"
             wda.InitialiseCommand()
@@ -252,7 +252,7 @@ Partial Module modFI
             wda.Dispose()
 
         Catch
-
+            wda.Dispose()
             MsgBox("Failed to add record to the audit trail")
         End Try
     End Sub
@@ -292,7 +292,7 @@ Partial Module modFI
 
         bBad = False
         ' Cannot have a line feed, carriage return or null character in the string
-        For f2 = 1 To 6
+        For f2 = 1 To 10
             g2 = Asc(Mid(encoded2, f2, 1))
             If g2 = 10 Or g2 = 13 Or g2 = 0 Then
                 encoded = ""
@@ -360,7 +360,10 @@ Partial Module modFI
             If i > 0 Then
                 j = InStr(i + 1, sTest, """")
                 k = InStr(i + 1, sTest, ",")
-                If k > 0 And k < j Then Mid(sTest, k, 1) = " "
+                Do While k > 0 And k < j
+                    Mid(sTest, k, 1) = " "
+                    k = InStr(k + 1, sTest, ",")
+                Loop
                 sTest = sLeft(sTest, i - 1) & sRight(sTest, Len(sTest) - i)
                 i = InStr(sTest, """")
                 sTest = sLeft(sTest, i - 1) & sRight(sTest, Len(sTest) - i)
@@ -382,7 +385,7 @@ Partial Module modFI
             wda.InitialiseDataAdapter()
             Dim dt As New System.Data.DataTable
             wda.FillDataTable(dt)
-            If dt.Rows.Count = 0 Then open_table_flag = True
+            If dt.Columns.Count = 0 Then open_table_flag = True
 
             wda.Dispose()
         Catch

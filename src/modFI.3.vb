@@ -29,11 +29,11 @@ Partial Module modFI
 
 
         Dim he1 As Long       ' end of the first head strip
-        Dim n1 As Integer     ' strip-out index
+        Dim n1 As Integer = -1     ' strip-out index
         Dim fNew As Boolean   ' found-New flag
         Dim i As Integer      ' loop index
         Dim hb2 As Long       ' begin of the second head strip
-        Dim n2 As Integer     ' strip-in index
+        Dim n2 As Integer = -1     ' strip-in index
         Dim j As Integer      ' loop index
         Dim arg1 As Long
         Dim arg2 As Long
@@ -114,8 +114,8 @@ Partial Module modFI
                 sn = sn + "{\f" + CStr(i) + "\" + Arr1((i)) + "}"
             Next i
 
-            '    Join them together as new RTF string.
-            s1 = Left(s1, he1) & sn & Right(s1, Len(s1) - arg1)
+            '    Join them together as new RTF string. A first piece with no font table is kept as it is.
+            If he1 > 0 Then s1 = Left(s1, he1) & sn & Right(s1, Len(s1) - arg1)
             s2 = Right(s2, Len(s2) - arg2 - 1)
 
             i = InStr(s2, "{\colortbl")
@@ -137,10 +137,12 @@ Partial Module modFI
 
 
             ' This runs in descending order so that \f12 is rewritten before \f1, whose text is a
-            ' prefix of it.
+            ' prefix of it. A rewritten number is marked with Chr(1) so that no later step of the
+            ' loop rewrites it again; the marks are taken out after the loop.
             For i = n2 To 0 Step -1
-                s2 = Replace(s2, "\f" + CStr(i), "\f" + CStr(ReferenceTable(i)))
+                s2 = Replace(s2, "\f" + CStr(i), "\f" + Chr(1) + CStr(ReferenceTable(i)))
             Next i
+            s2 = Replace(s2, Chr(1), "")
 
             ' s2 goes inside s1's closing brace.
             Join = Left(s1, InStrRev(s1, "}") - 1) & s2 & "}"

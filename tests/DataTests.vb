@@ -130,6 +130,13 @@ Public Class DataTests
         Assert.Equal("Dear parent", dt.Rows(0)("Contents"))
     End Sub
 
+    <Fact>
+    Public Sub Join_keeps_each_pieces_fonts()
+        Dim sFonts As String = "{\rtf1\ansi{\fonttbl{\f0\fnil Arial;}{\f1\fnil Times;}}\pard\f0 A\f1 B\par" & vbLf & "}"
+        Assert.Equal(sFonts.TrimEnd("}"c) & "\pard\f1 C\f0 D\par" & vbLf & "}",
+                     Join(sFonts, "{\rtf1\ansi{\fonttbl{\f0\fnil Times;}{\f1\fnil Arial;}}\pard\f0 C\f1 D\par" & vbLf & "}"))
+    End Sub
+
     Private Sub WDABase_update(ByVal sSql As String)
         Dim wda As New WDABase
         wda.update(sSql)

@@ -191,6 +191,7 @@ Public Class ImportTests
     <Fact>
     Public Sub sTidy_drops_the_quotes_and_blanks_a_comma_inside_them()
         Assert.Equal("S,9 Rata Rd  Unit 2,Nawton,", sTidy("S,""9 Rata Rd, Unit 2"",Nawton,"))
+        Assert.Equal("S,9 Rata Rd  Unit 2  Block B,Nawton,", sTidy("S,""9 Rata Rd, Unit 2, Block B"",Nawton,"))
         Assert.Equal("Rata,Nawton,", sTidy("""Rata"",Nawton,"))
         Assert.Equal("S,1,2,", sTidy("S,1,2,"))
     End Sub

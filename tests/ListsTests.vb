@@ -276,6 +276,7 @@ Public Class ListsTests
         school()
         run("INSERT INTO [Documents] ([Title],[Type],[Contents],[Format]) VALUES (?,?,?,?)", "Letter", "Student",
             "{\rtf1\ansi\deff0{\fonttbl{\f0\fnil Arial;}}\pard\f0\fs20 Dear \{Spec.col(102)\} of \{Spec.col(107)\}\par" & vbLf & "}", 1)
+        run("INSERT INTO [Documents] ([Title],[Type],[Contents],[Format]) VALUES (?,?,?,?)", "Note", "Student", "{\rtf1 Hi \{Spec.col(102)\}\par" & vbLf & "}", 0)
         Dim frm = reports()
         frm.cmdDocPrinting.PerformClick()
         frm.CheckBox4.Checked = True
@@ -287,6 +288,11 @@ Public Class ListsTests
         frm.cmdProcPrint.PerformClick()
         Assert.True(frm.cpd1.PageSettings.Landscape)
         Assert.Equal("Dear Tom of 10B" & vbLf & "Dear Aroha of 10A", page_text(frm.cpd1, 0).TrimEnd("|"c, vbLf(0)))
+        ' A document with no font table
+        frm.TabControl1.SelectedIndex = 7
+        frm.lstDocs.SelectedIndex = 1
+        frm.cmdProcPrint.PerformClick()
+        Assert.Equal("Hi Tom" & vbLf & "Hi Aroha", page_text(frm.cpd1, 0).TrimEnd("|"c, vbLf(0)))
     End Sub
 
     <Fact>

@@ -13,6 +13,13 @@ Public Class StartTests
         Dim iSteps As Integer = rows("Select * from [Structests]").Rows.Count
         open_database()
         Assert.Equal(iSteps, rows("Select * from [Structests]").Rows.Count)
+        ' The Employers table is there and empty, and its step has no marker
+        With New WDABase
+            .update("DELETE * FROM [Structests] WHERE [Title] = 'create_employers'")
+            .Dispose()
+        End With
+        open_database()
+        Assert.Equal(iSteps, rows("Select * from [Structests]").Rows.Count)
     End Sub
 
     <Fact>
