@@ -1355,7 +1355,7 @@ Public Class WDABase
                         oValues.Add(choppit(sEdetails(8), 30))
                     Case "[Email]"
                         q = q & stofield & " = ?,"
-                        oValues.Add(choppit(sEdetails(9), 80))
+                        oValues.Add(choppit(sEdetails(9), 50))
                     Case "[Note]"
                         q = q & stofield & " = ?,"
                         oValues.Add("" & sEdetails(10))
@@ -1373,7 +1373,7 @@ Public Class WDABase
                         oValues.Add(choppit(sEdetails(14), 50))
                     Case "[Website]"
                         q = q & stofield & " = ?,"
-                        oValues.Add(choppit(sEdetails(15), 50))
+                        oValues.Add(choppit(sEdetails(15), 80))
                 End Select
                 xfer_pos = InStr(sFieldsin, ",")
             Loop

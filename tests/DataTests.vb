@@ -104,10 +104,12 @@ Public Class DataTests
         wda.Dispose()
         Assert.NotEqual(-999L, lRec)
         sEdetails(2) = "Jo Bloggs"
+        sEdetails(15) = "https://www.acme-building-and-construction.co.nz/careers"
         wda = New WDABase
-        wda.save_employer(lRec, "[Contact]")
+        wda.save_employer(lRec, "[Contact],[Website]")
         wda.Dispose()
         Assert.Equal("Jo Bloggs", rows("Select * from [Employers]").Rows(0)("Contact"))
+        Assert.Equal(sEdetails(15), rows("Select * from [Employers]").Rows(0)("Website"))
         wda = New WDABase
         wda.delete_employer(lRec)
         wda.Dispose()
