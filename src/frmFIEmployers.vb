@@ -262,13 +262,12 @@ Public Class frmFIEmployers
             If Not txtEmployer.Text = sDatain Then
                 Call display_employers()
             End If
-            If bNew Then
+            If bNew Or Not txtEmployer.Text = sDatain Then
                 sEdetails(0) = "" & lEmpid.ToString
-                ' Finds the reloaded row by exact name, starting at row 1 to skip the header. With
-                ' duplicate names the first match wins. If nothing matches, iEmprow keeps its old
-                ' value.
+                ' Finds the reloaded row by its record ID, starting at row 1 to skip the header.
+                ' If nothing matches, iEmprow keeps its old value.
                 For i = 1 To grdEmployers.Rows - 1
-                    If grdEmployers.Cell(i, 1).Text = txtEmployer.Text Then
+                    If grdEmployers.Cell(i, 0).Text = lEmpid.ToString Then
                         iEmprow = i
                         Exit For
                     End If

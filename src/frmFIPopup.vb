@@ -38,8 +38,10 @@ Public Class frmFIPopup
 
     Private Sub txtItem_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtItem.KeyDown
         If e.KeyCode = Keys.Enter Then
+            ' The item is kept before save_entry clears the box, because the audit line needs it.
+            Dim sItem As String = txtItem.Text
             save_entry()
-            If bFIStudent Then add_to_audit(VB.Format(Today, "dd/MM/yyyy").ToString, VB.Format(Now, "hh:mm").ToString, sUsername, lStudentpassed.ToString, "Added new event " & txtItem.Text)
+            If bFIStudent Then add_to_audit(VB.Format(Today, "dd/MM/yyyy").ToString, VB.Format(Now, "HH:mm").ToString, sUsername, lStudentpassed.ToString, "Added new event " & sItem)
         End If
     End Sub
 

@@ -96,9 +96,10 @@ Partial Public Class frmFIStudents
                         bAdult = False
                     End If
                     sDetails = Nothing
-                    ' Each record gets a new array of slots 0 to 202, so no value carries over
-                    ' from the previous line.
+                    ' Each record gets a new array of slots 0 to 202 and no NSID, so no value
+                    ' carries over from the previous line.
                     ReDim sDetails(202)
+                    sID = ""
 
                     iField = 0
                     sLine = sTidy(sLine)

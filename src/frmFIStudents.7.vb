@@ -174,7 +174,7 @@ Partial Public Class frmFIStudents
                     ' duplicate.
                     Dim sSt As String = Trim(.Cell(i, 2).Text & .Cell(i, 3).Text)
                     For j = i + 1 To .Rows - 1
-                        If (.Cell(j, 2).Text & .Cell(j, 3).Text) = sSt Or .Cell(j, 6).Text = "X" Then
+                        If Trim(.Cell(j, 2).Text & .Cell(j, 3).Text) = sSt Or .Cell(j, 6).Text = "X" Then
                             Dim sResi As String = "" & .Cell(i, 6).Text
                             Dim sResj As String = "" & .Cell(j, 6).Text
                             ' Rows are only marked here. Equal results drop the earlier row i, and

@@ -19,7 +19,11 @@ Public Class FormsTests
         type_in(frm.txtContact, "Sam Lee")
         click_cell(frm.grdEmployers, 1, 1)
         type_in(frm.txtPhone, "09 555 9999")
-        click_cell(frm.grdEmployers, 2, 1)
+        ' Renamed, the employer sorts after Bay Motors; the next edit lands on its own row.
+        type_in(frm.txtEmployer, "Zeta Builders")
+        type_in(frm.txtEmail, "jo@zeta.nz")
+        Assert.Equal("Bay Motors||Zeta Builders|jo@zeta.nz", frm.grdEmployers.Cell(1, 1).Text & "|" & frm.grdEmployers.Cell(1, 13).Text & "|" & frm.grdEmployers.Cell(2, 1).Text & "|" & frm.grdEmployers.Cell(2, 13).Text)
+        click_cell(frm.grdEmployers, 1, 1)
         answer("Yes")
         raise(frm.cmdDelete, "OnClick")
         answer("OK")
@@ -31,7 +35,7 @@ Public Class FormsTests
         frm.Show()
         Assert.Equal(2, frm.grdEmployers.Rows)
         click_cell(frm.grdEmployers, 1, 1)
-        Assert.Equal("Acme Builders|Jo Brown|09 555 9999|jo@acme.nz", frm.txtEmployer.Text & "|" & frm.txtContact.Text & "|" & frm.txtPhone.Text & "|" & frm.txtEmail.Text)
+        Assert.Equal("Zeta Builders|Jo Brown|09 555 9999|jo@zeta.nz", frm.txtEmployer.Text & "|" & frm.txtContact.Text & "|" & frm.txtPhone.Text & "|" & frm.txtEmail.Text)
         Assert.Equal(1, rows("Select * from [Employers]").Rows.Count)
         frm.Close()
     End Sub

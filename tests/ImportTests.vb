@@ -158,9 +158,13 @@ Public Class ImportTests
         sCMPath = ""
         add_student("Baker", "1002", "1002002", "07 111 0000")
         make_selbetor("1002|1002002|Baker|Ann|11KB|11|211", "2001|2001001|Brown|Ruby|9RB|9|111", "2002|2002002|Te Rangi|Mere|13TR|13|311")
+        ' A line without a type after an S line: its fields in the program's own order, no NSID.
+        File.AppendAllText(Path.Combine(sDbasepath, "selbetor.csv"), "3001,Ngata,,,Tama,12NT,,,12,M,311,,01/02/2008" & vbCrLf)
         import(System.Windows.Forms.DialogResult.Cancel, True)
         Dim dt As DataTable = rows("Select [Family name],[Class],[Ethnicity],[Home phone],[Address1],[CG1Name],[Changed] from [Students] order by [Family name]")
-        Assert.Equal(3, dt.Rows.Count)
+        Assert.Equal(4, dt.Rows.Count)
+        Assert.Equal("Ngata|12NT|Pasifika||||1", String.Join("|", dt.Rows(2).ItemArray))
+        dt.Rows.RemoveAt(2)
         Assert.Equal("Baker|11KB|Maori|07 300 1002|9 Rata Rd  Unit 2|Carer Baker|1", String.Join("|", dt.Rows(0).ItemArray))
         Assert.Equal("Brown|9RB|European|07 300 2001|9 Rata Rd  Unit 2|Carer Brown|1", String.Join("|", dt.Rows(1).ItemArray))
         Assert.Equal("Te Rangi|13TR|Pasifika|07 300 2002|9 Rata Rd  Unit 2|Carer Te Rangi|1", String.Join("|", dt.Rows(2).ItemArray))

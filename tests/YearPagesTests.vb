@@ -103,6 +103,21 @@ Public Class YearPagesTests
         choose(frm.lstFavsubs9, "Maths", "Art")
         choose(frm.lstBestsubs9, "Maths", "Science")
         choose(frm.lstValues9)
+        ' A student adds a category and an entry to the list; the audit lines keep the 24-hour time.
+        Dim frmSel As New frmFISelection With {.sSource = "Skills"}
+        frmSel.Show()
+        Dim sBefore As String = Format(Now, "HH:mm")
+        bFIStudent = True
+        frmSel.txtcategory.Text = "Trades"
+        raise(frmSel.txtcategory, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+        frmSel.ListBox2.SelectedItem = "Trades"
+        frmSel.txtEntry.Text = "Welding"
+        raise(frmSel.txtEntry, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+        bFIStudent = False
+        frmSel.Close()
+        Dim dtAudit As DataTable = rows("Select [Entry_time],[Change] from [Audit_Trail] order by [ID]")
+        Assert.Equal("Added new category Trades under Skills|Added Welding to Trades under Skills", dtAudit.Rows(0)(1) & "|" & dtAudit.Rows(1)(1))
+        Assert.Contains(dtAudit.Rows(1)(0).ToString, {sBefore, Format(Now, "HH:mm")})
         type_in(frm.txtQualities9, "Kind")
         type_in(frm.txtIdeas9, "Builder")
         frm.grdGoals9.Cell(1, 2).Text = "Make the team"
@@ -251,13 +266,21 @@ Public Class YearPagesTests
         Dim lRec As Long = add_student("13")
         Dim frm = open(lRec)
         frm.cmdDestination.PerformClick()
+        ' The student adds the entry, so an audit line names it, at the time on the 24-hour clock.
+        Dim sBefore As String = Format(Now, "HH:mm")
         Using on_dialog(Of frmFIPopup)(Sub(f)
                                            f.txtItem.Text = "Polytechnic"
+                                           bFIStudent = True
+                                           lStudentpassed = lRec
                                            raise(f.txtItem, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+                                           bFIStudent = False
                                            f.Button1.PerformClick()
                                        End Sub)
             frm.cmdAdddestinations.PerformClick()
         End Using
+        Dim dtAudit As DataTable = rows("Select [Entry_time],[Student_ID],[Change] from [Audit_Trail]")
+        Assert.Contains(dtAudit.Rows(0)(0).ToString, {sBefore, Format(Now, "HH:mm")})
+        Assert.Equal(lRec & "|Added new event Polytechnic", dtAudit.Rows(0)(1) & "|" & dtAudit.Rows(0)(2))
         Assert.True(frm.Enabled)
         Assert.Equal("Unknown|Polytechnic|", items(frm.cmbDestination))
         Dim sLong As String = "Bachelor of Nursing at the Eastern Institute of Technology, Napier"
@@ -355,8 +378,9 @@ Public Class YearPagesTests
     <Fact>
     Public Sub Summary_totals_levels_1_to_5_of_standards_with_a_year()
         standards_file()
-        Dim lRec As Long = add_student("13", "NZQA", "2024|91500|3|4|E|4|I|Maths|A~2024|91501|3|5|N|0|I|Maths|B~2024|31000|5|10|A|10|I|Ag|C~" & _
+        Dim lRec As Long = add_student("13", "NZQA", "2024|91500|3|4|E|4|I|Maths|A~2024|91501|3|5|N|0|I|Maths|B~2024|31000|5|10|A|10|I|Ag|C~2024|91500 v2|3|4|E|4|I|Maths|A~" & _
             "2024|32000|6|8|A|8|I|Ag|D~2024|33000|4|3|X|0|I|Ag|E~")
+        ' 91500 v2 is 91500 again, so it is counted once.
         Dim frm = open(lRec)
         frm.cmdStandards.PerformClick()
         Dim sSummary As String = ""
