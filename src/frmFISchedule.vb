@@ -100,13 +100,13 @@ Partial Public Class frmFISchedule
 
                                         'See if the record already exists
 
+                                        Dim WBase As WDABase
+                                        WBase = New WDABase
                                         Try
                                             ' Any entry at the same date, time and user blocks the
                                             ' copy, student or not. If this lookup throws, the
                                             ' error is swallowed and bfinished stays False, so the
                                             ' entry is still saved.
-                                            Dim WBase As WDABase
-                                            WBase = New WDABase
                                             WBase.OpenConnection()
                                             WBase.SQL = "Select [Appointment_date] from [Appointments] where [Appointment_date] = '" & sDate & "' and [Appointment_time] =  '" & modFI.twinapostrophes(sAppDetails(2)) & "' and [User] = '" & modFI.twinapostrophes(slUsername) & "'"
                                             WBase.InitialiseCommand()
@@ -118,8 +118,9 @@ Partial Public Class frmFISchedule
                                                 bfinished = True
                                             End If
                                             dtBase.Dispose()
-                                            WBase.Dispose()
                                         Catch
+                                        Finally
+                                            WBase.Dispose()
                                         End Try
 
                                         'Save the record of it doesn't already exist
@@ -138,10 +139,12 @@ Partial Public Class frmFISchedule
                             End While
 
                         End If
-                        WTemp.Dispose()
                     Catch odbcExc As OleDbException
-                        ' This throw skips the cursor reset below, so the wait cursor stays on.
+                        ' The cursor reset below is skipped by this throw, so it is done here.
+                        Me.Cursor = System.Windows.Forms.Cursors.Arrow
                         Throw New System.Exception(odbcExc.Message, odbcExc.InnerException)
+                    Finally
+                        WTemp.Dispose()
                     End Try
                 End With
                                               

@@ -143,9 +143,9 @@ Public Class frmFISearch
 
         ' Empty text leaves only row 0.
         If sLook <> "" Then
+            Dim WDA As WDABase
+            WDA = New WDABase
             Try
-                Dim WDA As WDABase
-                WDA = New WDABase
                 WDA.OpenConnection()
                 WDA.SQL = "Select [ID], [Family name], [First names], [Preferred name],[Class] from [Students] where left(ucase([Family name])," & iLen & ") = '" & twinapostrophes(sLook) & "' ORDER BY [Family name], [First names]"
                 WDA.InitialiseCommand()
@@ -181,9 +181,10 @@ Public Class frmFISearch
                     Next
 
                 End If
-                WDA.Dispose()
             Catch odbcExc As OleDbException
                 Throw New System.Exception(odbcExc.Message, odbcExc.InnerException)
+            Finally
+                WDA.Dispose()
             End Try
 
         End If

@@ -551,10 +551,11 @@ Partial Public Class frmFIStudents
 
             End If
             ' The data object is disposed on both paths. After an error the grid keeps the header
-            ' and any rows already added, with no message.
+            ' and any rows already added, and a message says the list is not whole.
             WDA.Dispose()
         Catch
             WDA.Dispose()
+            MsgBox("Failed to read all of the appointments")
         End Try
     End Sub
 

@@ -127,9 +127,9 @@ Partial Public Class frmFIStudents
                     If .Cell(.Rows - 1, 8).Text = "I" Or .Cell(.Rows - 1, 8).Text = "E" Then
                         internal_external = True
                     End If
-                    ' An empty Domain with text in Int/Ext moves that text to Domain and clears
-                    ' Int/Ext.
-                    If .Cell(.Rows - 1, 8).Text <> "" And .Cell(.Rows - 1, 9).Text = "" Then
+                    ' An empty Domain with text other than I or E in Int/Ext moves that text to
+                    ' Domain and clears Int/Ext.
+                    If Not internal_external And .Cell(.Rows - 1, 8).Text <> "" And .Cell(.Rows - 1, 9).Text = "" Then
                         .Cell(.Rows - 1, 9).Text = .Cell(.Rows - 1, 8).Text
                         .Cell(.Rows - 1, 8).Text = ""
                     End If

@@ -70,7 +70,7 @@ Partial Public Class frmFIStudents
 
     Private Sub frmFIStudents_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
 
-        If e.KeyCode.ToString = "18" Then
+        If e.KeyValue = 18 Then
             Beep()
         End If
 
