@@ -127,9 +127,9 @@ Partial Public Class frmFIStudents
                     If .Cell(.Rows - 1, 8).Text = "I" Or .Cell(.Rows - 1, 8).Text = "E" Then
                         internal_external = True
                     End If
-                    ' An empty Domain with text in Int/Ext moves that text to Domain and clears
-                    ' Int/Ext.
-                    If .Cell(.Rows - 1, 8).Text <> "" And .Cell(.Rows - 1, 9).Text = "" Then
+                    ' An empty Domain with text other than I or E in Int/Ext moves that text to
+                    ' Domain and clears Int/Ext.
+                    If Not internal_external And .Cell(.Rows - 1, 8).Text <> "" And .Cell(.Rows - 1, 9).Text = "" Then
                         .Cell(.Rows - 1, 9).Text = .Cell(.Rows - 1, 8).Text
                         .Cell(.Rows - 1, 8).Text = ""
                     End If
@@ -174,7 +174,7 @@ Partial Public Class frmFIStudents
                     ' duplicate.
                     Dim sSt As String = Trim(.Cell(i, 2).Text & .Cell(i, 3).Text)
                     For j = i + 1 To .Rows - 1
-                        If (.Cell(j, 2).Text & .Cell(j, 3).Text) = sSt Or .Cell(j, 6).Text = "X" Then
+                        If Trim(.Cell(j, 2).Text & .Cell(j, 3).Text) = sSt Or .Cell(j, 6).Text = "X" Then
                             Dim sResi As String = "" & .Cell(i, 6).Text
                             Dim sResj As String = "" & .Cell(j, 6).Text
                             ' Rows are only marked here. Equal results drop the earlier row i, and
