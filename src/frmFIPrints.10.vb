@@ -9,8 +9,8 @@ Partial Public Class frmFIPrints
     Private Sub grdDocs_Click(ByVal Sender As Object, ByVal e As System.EventArgs) Handles grdDocs.Click
 
         Dim frow As Integer = grdDocs.MouseRow()
-        iDocrow = frow
         If frow > 0 Then
+            iDocrow = frow
             ' bLoading stays True while the fields are filled. This keeps the title and option
             ' handlers from writing back to the grid or saving a document that was only opened.
             bLoading = True

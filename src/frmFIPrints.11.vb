@@ -297,7 +297,7 @@ Partial Public Class frmFIPrints
         For i = 1 To grdHold.Rows - 1
             s1 = Trim(grdHold.Cell(i, 2).Text & grdHold.Cell(i, 3).Text)
             For j = i + 1 To (grdHold.Rows - 1)
-                If grdHold.Cell(j, 2).Text & grdHold.Cell(j, 3).Text = s1 Or grdHold.Cell(j, 6).Text = "X" Then
+                If Trim(grdHold.Cell(j, 2).Text & grdHold.Cell(j, 3).Text) = s1 Or grdHold.Cell(j, 6).Text = "X" Then
                     s2 = "" & grdHold.Cell(i, 6).Text
                     s3 = "" & grdHold.Cell(j, 6).Text
                     If s2 = "Del" Or s3 = "Del" Then

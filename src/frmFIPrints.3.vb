@@ -118,12 +118,16 @@ Partial Public Class frmFIPrints
                                 ' If the student row is missing, the appointment is not counted
                                 ' anywhere.
                                 If tableApp.Rows.Count > 0 Then
-                                    sYear = CType(tableApp.Rows(0)(0), String) ' yearlevel
+                                    sYear = "" & tableApp.Rows(0)(0) ' yearlevel
                                     sGender = "" & tableApp.Rows(0)(1) 'gender 
                                     sEthnicity = get_ethnicity("" & tableApp.Rows(0)(2))
                                     ' Year levels 7 to 14 land on grid rows 2 to 9, matching the
                                     ' row labels set above. Row 10 holds the totals.
                                     iYear = CInt(Val(sYear) - 5)
+                                    If iYear < 2 Or iYear > 9 Then
+                                        ' No year, or one outside 7 to 14: a non-student, in the totals row.
+                                        grdAnalysis.Cell(10, 19).Text = (Val(grdAnalysis.Cell(10, 19).Text) + 1).ToString
+                                    Else
                                     'sEthnicity
                                     Select Case sEthnicity
                                         Case "European"
@@ -158,6 +162,7 @@ Partial Public Class frmFIPrints
                                     grdAnalysis.Cell(10, iColumn + 2).Text = (Val(grdAnalysis.Cell(10, iColumn + 2).Text) + 1).ToString
                                     grdAnalysis.Cell(10, 16 + iGender).Text = (Val(grdAnalysis.Cell(10, 16 + iGender).Text) + 1).ToString
                                     grdAnalysis.Cell(10, 18).Text = (Val(grdAnalysis.Cell(10, 18).Text) + 1).ToString
+                                    End If
                                 End If
                                 DAS.Dispose()
                             End If
@@ -174,6 +179,8 @@ Partial Public Class frmFIPrints
             ' not the OleDb exception itself.
             Throw New System.Exception(ex.Message, ex.InnerException)
 
+        Finally
+            DA.Dispose()
         End Try
 
         ' An empty document is started and ended so that any earlier report is replaced.

@@ -106,8 +106,10 @@ Partial Public Class frmFIPrints
                                     oWDA1.InitialiseDataAdapter()
                                     Dim oDataTable1 As DataTable = New DataTable
                                     oWDA1.FillDataTable(oDataTable1)
+                                    ' A student not found is counted as a non-student.
+                                    iYrLevel = 28
                                     If oDataTable1.Rows.Count > 0 Then
-                                        sTmp2 = oDataTable1.Rows(0).Item(0)
+                                        sTmp2 = "" & oDataTable1.Rows(0).Item(0)
                                         Dim sTmp3 As String = "" & oDataTable1.Rows(0).Item(1)
                                         sEthnicity = get_ethnicity("" & oDataTable1.Rows(0).Item(2))
                                         ' Each year maps to the first column of its M/F/T group,
@@ -171,6 +173,8 @@ Partial Public Class frmFIPrints
             ' Only the message and the inner exception of the OLE DB error are carried into the
             ' new exception.
             Throw New System.Exception(oExcept.Message, oExcept.InnerException)
+        Finally
+            oWDA.Dispose()
         End Try
         ' iOrder counts only appointments that were actually tallied. When it is zero, an empty
         ' document is started and ended, so nothing is rendered.

@@ -307,6 +307,8 @@ Partial Public Class frmFIPrints
             ' exception.
             Throw New System.Exception(myerror.Message, myerror.InnerException)
 
+        Finally
+            da.Dispose()
         End Try
 
         grd = Nothing
@@ -478,7 +480,7 @@ Partial Public Class frmFIPrints
                         datatab3 = New DataTable
                         da3.FillDataTable(datatab3)
                         If datatab3.Rows.Count > 0 Then
-                            sql_a = datatab3.Rows(0)(0)
+                            sql_a = "" & datatab3.Rows(0)(0)
                             sClassid = "" & datatab3.Rows(0)(1)
                         End If
                         datatab3.Dispose()
@@ -656,6 +658,9 @@ Partial Public Class frmFIPrints
 
             Throw New System.Exception(myerror.Message, myerror.InnerException)
 
+        Finally
+            da.Dispose()
+            If da3 IsNot Nothing Then da3.Dispose()
         End Try
 
         grd = Nothing

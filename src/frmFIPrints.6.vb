@@ -371,6 +371,8 @@ Partial Public Class frmFIPrints
                 End Try
             Catch oerr
                 Throw New Exception(oerr.Message, oerr.InnerException)
+            Finally
+                odba.Dispose()
             End Try
         End With
 

@@ -350,6 +350,8 @@ Partial Public Class frmFIPrints
                 ' Only OleDb errors are wrapped. The new exception keeps the message and inner
                 ' exception but not the original as its inner exception.
                 Throw New Exception(myException.Message, myException.InnerException)
+            Finally
+                GenConnection.Dispose()
             End Try
 
         End With

@@ -39,8 +39,9 @@ Partial Public Class frmFIPrints
             FileOpen(iFexport, sExportfilename, OpenMode.Output, OpenAccess.Write, OpenShare.Shared)
         End If
 
-        '*** Calculate current page's printable width, in the orientation chosen ***
+        '*** Calculate current page's printable width, in the orientation and margins printed ***
         cpd1.PageSettings.Landscape = optLandscape.Checked
+        cpd1.PageSettings.Margins.Left = 40 : cpd1.PageSettings.Margins.Right = 40
         lPagewidth = (cpd1.PageSettings.PrintableArea.Width - cpd1.PageSettings.Margins.Left - cpd1.PageSettings.Margins.Right)
 
         lTotal = 0
@@ -135,7 +136,7 @@ Partial Public Class frmFIPrints
                             If sGroup = "" Then
                                 sGroup = "Blank"
                             End If
-                            If InStr(sGroupstring, sGroup) > 0 Then
+                            If InStr(sGroupstring, "|" & sGroup & "|") > 0 Then
                                 bRowOK = True
                             End If
                         ElseIf optBy_class.Checked Then
@@ -143,7 +144,7 @@ Partial Public Class frmFIPrints
                             If sGroup = "" Then
                                 sGroup = "Blank"
                             End If
-                            If InStr(sGroupstring, sGroup) > 0 Then
+                            If InStr(sGroupstring, "|" & sGroup & "|") > 0 Then
                                 bRowOK = True
                             End If
                         ElseIf optBy_group.Checked Then
@@ -151,7 +152,7 @@ Partial Public Class frmFIPrints
                             If sGroup = "" Then
                                 sGroup = "Blank"
                             End If
-                            If InStr(sGroupstring, sGroup) > 0 Then
+                            If InStr(sGroupstring, "|" & sGroup & "|") > 0 Then
                                 bRowOK = True
                             End If
                         End If
@@ -269,7 +270,7 @@ Partial Public Class frmFIPrints
             For i = 0 To dt.Rows.Count - 1
                 bRowOK = False
 
-                Dim sWork As String = dt.Rows(i)(3)
+                Dim sWork As String = "" & dt.Rows(i)(3)
 
                 lKidrec = Val("" & dt.Rows(i)(0))
 

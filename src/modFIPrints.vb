@@ -169,7 +169,7 @@ Partial Module modFIPrints
                     sSText = sRight(sSText, Len(sSText) - lStart)
                     lStart = InStr(sSText, "|")
                     If lStart > 0 Then
-                        sOut = "|" & Trim(sLeft(sSText, 5)) & "|"
+                        sOut = "|" & Trim(sLeft(sLeft(sSText, lStart - 1), 5)) & "|"
                         sSText = sRight(sSText, Len(sSText) - lStart)
                         lStart = InStr(sSText, "|")
                         If lStart > 0 Then
@@ -284,7 +284,7 @@ Partial Module modFIPrints
             sMessage = sMessage & Chr(13) & Chr(10)
         ElseIf iNumlit(5) + iNumlit(7) > 3 Then
             frmFIPrints.grdAnalysis.Cell(2, 1).Text = "Passed"
-            iDummy = iDummy + iNumlit(7) - 4
+            iDummy = iDummy + iNumlit(5) - 4
         End If
         If iNumlit(6) > 3 Then
             frmFIPrints.grdAnalysis.Cell(3, 1).Text = "Passed"

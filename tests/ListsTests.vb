@@ -161,6 +161,9 @@ Public Class ListsTests
     <Fact>
     Public Sub Appointments_list_by_staff_or_by_student_over_the_dates()
         school()
+        ' A student with no year level is in no year's list.
+        run("INSERT INTO [Appointments] ([Appointment_date],[Student],[Student_ID],[User],[Class]) VALUES (?,?,?,?,?)",
+            "05/11/2024", "Nobody, Nora", add_student("Nobody", "Nora", Nothing, "10A", "Rimu"), "Administrator", "10A")
         Dim frm = lists(3, "Year 10", "Year 11")
         frm.dtp3.Value = #11/1/2024#
         frm.dtp4.Value = #12/3/2024#
@@ -171,6 +174,7 @@ Public Class ListsTests
                         "Patel, Ravi|Administrator|10A|03/12/2024|13:00|Course advice|Retail|" &
                         "Ngata, Aroha|Jane Smith|10A|01/12/2024|14:00|Careers|Apprenticeships|", page_text(frm.cpd1, 0))
         Assert.Contains("|Brown, Tom|Jane Smith|10B|10/11/2024|", page_text(frm.cpd1, 1))
+        Assert.DoesNotContain("Nobody", page_text(frm.cpd1, 0))
         frm.cmdPredesignedlists.PerformClick()
         frm.optApptments2.Checked = True
         frm.optFormat3.Checked = True
@@ -199,6 +203,7 @@ Public Class ListsTests
         frm.cmdGenerate.PerformClick()
         Assert.Equal("Hillside College      Credits", frm.cpd1.PageHeader.RenderText.Text)
         Assert.Equal("Surname|Class|Level 1 Literacy credits|Brown|10B|8|Duke|11A|0|Li|9A|0|Ngata|10A|10|Patel|10A|0|5||18|", page_text(frm.cpd1, 0))
+        Dim dFirst As Double = Val(frm.grdList.Cell(5, 1).Text)
         frm.cmdGenerateanalysis.PerformClick()
         frm.optLandscape.Checked = True
         frm.cmdGenerate.PerformClick()
@@ -210,11 +215,16 @@ Public Class ListsTests
         Assert.False(frm.cpd1.PageSettings.Landscape)
         ' The columns share the page printed on: 1169 against 827 less the margins.
         Assert.InRange(dLandscape / Val(frm.grdList.Cell(5, 1).Text), 1.4, 1.5)
+        ' The form's first list has the printed margins too.
+        Assert.Equal(dFirst, Val(frm.grdList.Cell(5, 1).Text))
     End Sub
 
     <Fact>
     Public Sub Designed_list_takes_the_chosen_years_classes_or_groups()
         school()
+        ' Year 1, class 0A and group Kaur are within 11, 10A and Kauri, but not chosen.
+        add_student("Tiny", "Tim", "1", "0A", "Kaur")
+        add_student("Nobody", "Nora", Nothing, "12C", "Totara")
         Dim frm = designed_list("Family name")
         For Each oChoice In New Object() {New Object() {frm.optBy_year, "11", "Duke|"},
                                           New Object() {frm.optBy_class, "10A", "Ngata|Patel|"},
@@ -225,6 +235,13 @@ Public Class ListsTests
             frm.cmdGenerate.PerformClick()
             Assert.Equal("Family name|" & oChoice(2), page_text(frm.cpd1, 0))
         Next
+        ' A page a class, with a student of no year level.
+        frm.cmdGenerateanalysis.PerformClick()
+        frm.optBy_class.Checked = True
+        frm.optSeparate.Checked = True
+        frm.lstClass.SelectedItems.Add("12C")
+        frm.cmdGenerate.PerformClick()
+        Assert.Contains("|Nobody|", page_text(frm.cpd1, 0))
     End Sub
 
     <Fact>
@@ -269,6 +286,13 @@ Public Class ListsTests
         Assert.Equal("Careers letter", frm.txtTitle.Text)
         Assert.Equal(sText, frm.rtbDoc.Text.TrimEnd)
         Assert.True(frm.optLandscape2.Checked)
+        ' A click below the documents leaves this one open, and a new title is its own.
+        Dim dgv As System.Windows.Forms.DataGridView = frm.grdDocs.Controls(0)
+        GetType(System.Windows.Forms.DataGridView).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dgv, {New System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 1, 5, dgv.Height - 3, 0)})
+        raise(dgv, "OnClick")
+        type_in(frm.txtTitle, "Careers letter 2")
+        Assert.Equal("Careers letter 2", rows("Select [Title] from [Documents]").Rows(0)(0))
+        Assert.Equal(sText, frm.rtbDoc.Text.TrimEnd)
     End Sub
 
     <Fact>
@@ -292,6 +316,8 @@ Public Class ListsTests
     <Fact>
     Public Sub Details_export_of_year_10_holds_details_standards_summary_and_literacy()
         Dim sFolder As String = school()
+        ' The same standard twice, its code with a space after: counted once, at its best result.
+        run("UPDATE [Students] SET [NZQA] = ? WHERE [Family name] = 'Patel'", "2024|90853 Eng|1|10|N|0|~2024|90853 Eng|1|10|A|10|~")
         Dim sFile As String = Path.Combine(sFolder, "details.txt")
         Dim frm = reports()
         frm.cmdExport.PerformClick()
@@ -307,6 +333,7 @@ Public Class ListsTests
         Assert.Contains("Level 1 Literacy : Passed" & vbCrLf & vbCrLf & "Level 1 Numeracy : Passed", sText)
         Assert.Contains("Student : Tom Brown", sText)
         Assert.Contains("Student : Ravi Patel", sText)
+        Assert.Contains("Level 1 :  Standards taken: 1   Credits taken: 10   Credits gained: 10", sText)
         Assert.DoesNotContain("Duke", sText)
     End Sub
 

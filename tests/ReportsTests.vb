@@ -165,6 +165,17 @@ Public Class ReportsTests
         Assert.Equal(cells(28, "8=1", "9=1", "10=1", "12=1", "25=1", "26=1", "27=2"), row_of(frm.cpd1, 0, "Initial interview", 28))
         Assert.Equal(cells(28, "7=1", "9=1", "11=2", "12=2", "25=1", "26=2", "27=3"), row_of(frm.cpd1, 0, "Course advice", 28))
         Assert.Equal(cells(28, "7=1", "8=1", "9=2", "10=1", "11=2", "12=3", "25=2", "26=3", "27=5"), row_of(frm.cpd1, 0, "Totals", 28))
+        ' A student not found, or with no year level, is a non-student, here and by gender.
+        add_appointment("06/03/2024", "Administrator", 999, "Initial interview")
+        add_appointment("07/03/2024", "Administrator", add_student("Nobody", Nothing, "F", "Maori"), "Course advice")
+        frm.cmdPredesignedanalyses.PerformClick()
+        frm.cmdPrintAnalyses.PerformClick()
+        Assert.Equal(cells(28, "8=1", "9=1", "10=1", "12=1", "25=1", "26=1", "27=2", "28=1"), row_of(frm.cpd1, 0, "Initial interview", 28))
+        Assert.Equal(cells(28, "7=1", "8=1", "9=2", "10=1", "11=2", "12=3", "25=2", "26=3", "27=5", "28=2"), row_of(frm.cpd1, 0, "Totals", 28))
+        frm.cmdPredesignedanalyses.PerformClick()
+        frm.optGender.Checked = True
+        frm.cmdPrintAnalyses.PerformClick()
+        Assert.Equal(tally("MF", "EM", "AM", "EF", "OF") & "1|", row_of(frm.cpd1, 0, "Totals", 19))
     End Sub
 
     <Fact>
