@@ -128,40 +128,40 @@ Partial Public Class frmFIPrints
                                         ' No year, or one outside 7 to 14: a non-student, in the totals row.
                                         grdAnalysis.Cell(10, 19).Text = (Val(grdAnalysis.Cell(10, 19).Text) + 1).ToString
                                     Else
-                                    'sEthnicity
-                                    Select Case sEthnicity
-                                        Case "European"
-                                            iColumn = 1
-                                        Case "Maori"
-                                            iColumn = 4
-                                        Case "Pasifika"
-                                            iColumn = 7
-                                        Case "Asian"
-                                            iColumn = 10
-                                        Case Else
-                                            iColumn = 13
-                                    End Select
-                                    'gender
-                                    Select Case sGender
-                                        ' Any other value, including blank, is counted as female.
-                                        Case "M", "Male"
-                                            iGender = 0 '"Male"
-                                        Case Else
-                                            iGender = 1 ' female 
-                                    End Select
-                                    incount = incount + 1
-                                    grdAnalysis.Cell(iYear, iColumn + iGender).Text = (Val(grdAnalysis.Cell(iYear, iColumn + iGender).Text) + 1).ToString
-                                    grdAnalysis.Cell(iYear, iColumn + 2).Text = (Val(grdAnalysis.Cell(iYear, iColumn + 2).Text) + 1).ToString
-                                    ' Columns 16 and 17 hold male and female counts across all
-                                    ' ethnicities, and column 18 holds the overall total.
-                                    grdAnalysis.Cell(iYear, 16 + iGender).Text = (Val(grdAnalysis.Cell(iYear, 16 + iGender).Text) + 1).ToString
-                                    'column eighteen  -> totals
-                                    grdAnalysis.Cell(iYear, 18).Text = (Val(grdAnalysis.Cell(iYear, 18).Text) + 1).ToString
-                                    ' totals accross all years
-                                    grdAnalysis.Cell(10, iColumn + iGender).Text = (Val(grdAnalysis.Cell(10, iColumn + iGender).Text) + 1).ToString
-                                    grdAnalysis.Cell(10, iColumn + 2).Text = (Val(grdAnalysis.Cell(10, iColumn + 2).Text) + 1).ToString
-                                    grdAnalysis.Cell(10, 16 + iGender).Text = (Val(grdAnalysis.Cell(10, 16 + iGender).Text) + 1).ToString
-                                    grdAnalysis.Cell(10, 18).Text = (Val(grdAnalysis.Cell(10, 18).Text) + 1).ToString
+                                        'sEthnicity
+                                        Select Case sEthnicity
+                                            Case "European"
+                                                iColumn = 1
+                                            Case "Maori"
+                                                iColumn = 4
+                                            Case "Pasifika"
+                                                iColumn = 7
+                                            Case "Asian"
+                                                iColumn = 10
+                                            Case Else
+                                                iColumn = 13
+                                        End Select
+                                        'gender
+                                        Select Case sGender
+                                            ' Any other value, including blank, is counted as female.
+                                            Case "M", "Male"
+                                                iGender = 0 '"Male"
+                                            Case Else
+                                                iGender = 1 ' female 
+                                        End Select
+                                        incount = incount + 1
+                                        grdAnalysis.Cell(iYear, iColumn + iGender).Text = (Val(grdAnalysis.Cell(iYear, iColumn + iGender).Text) + 1).ToString
+                                        grdAnalysis.Cell(iYear, iColumn + 2).Text = (Val(grdAnalysis.Cell(iYear, iColumn + 2).Text) + 1).ToString
+                                        ' Columns 16 and 17 hold male and female counts across all
+                                        ' ethnicities, and column 18 holds the overall total.
+                                        grdAnalysis.Cell(iYear, 16 + iGender).Text = (Val(grdAnalysis.Cell(iYear, 16 + iGender).Text) + 1).ToString
+                                        'column eighteen  -> totals
+                                        grdAnalysis.Cell(iYear, 18).Text = (Val(grdAnalysis.Cell(iYear, 18).Text) + 1).ToString
+                                        ' totals accross all years
+                                        grdAnalysis.Cell(10, iColumn + iGender).Text = (Val(grdAnalysis.Cell(10, iColumn + iGender).Text) + 1).ToString
+                                        grdAnalysis.Cell(10, iColumn + 2).Text = (Val(grdAnalysis.Cell(10, iColumn + 2).Text) + 1).ToString
+                                        grdAnalysis.Cell(10, 16 + iGender).Text = (Val(grdAnalysis.Cell(10, 16 + iGender).Text) + 1).ToString
+                                        grdAnalysis.Cell(10, 18).Text = (Val(grdAnalysis.Cell(10, 18).Text) + 1).ToString
                                     End If
                                 End If
                                 DAS.Dispose()
@@ -171,7 +171,6 @@ Partial Public Class frmFIPrints
 
                 Next i
             End If
-            DA.Dispose()
 
         Catch ex As OleDbException
 

@@ -168,7 +168,6 @@ Partial Public Class frmFIPrints
                     End If
                 Next
             End If
-            oWDA.Dispose()
         Catch oExcept As OleDbException
             ' Only the message and the inner exception of the OLE DB error are carried into the
             ' new exception.

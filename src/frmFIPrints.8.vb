@@ -41,7 +41,8 @@ Partial Public Class frmFIPrints
 
         '*** Calculate current page's printable width, in the orientation and margins printed ***
         cpd1.PageSettings.Landscape = optLandscape.Checked
-        cpd1.PageSettings.Margins.Left = 40 : cpd1.PageSettings.Margins.Right = 40
+        cpd1.PageSettings.Margins.Left = 40
+        cpd1.PageSettings.Margins.Right = 40
         lPagewidth = (cpd1.PageSettings.PrintableArea.Width - cpd1.PageSettings.Margins.Left - cpd1.PageSettings.Margins.Right)
 
         lTotal = 0
