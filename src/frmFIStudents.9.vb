@@ -38,7 +38,7 @@ Partial Public Class frmFIStudents
     Private Sub frmFIStudents_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ' Resize comes while InitializeComponent sets the size too, before the controls exist.
         If SplitContainer1 Is Nothing Then Exit Sub
-        ' The list and the pages keep to the form's height, as Button1_Click_1 sets it.
+        ' The list and the pages keep to the form's height, as cmdAllyears_Click sets it.
         SplitContainer1.Height = Me.Height - 80
     End Sub
 
