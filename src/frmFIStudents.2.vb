@@ -40,7 +40,7 @@ Partial Public Class frmFIStudents
         Dim sFields As String
         Dim sValues As String
         Dim sID As String
-        Dim e2 As Boolean
+        Dim bBad As Boolean
         Dim dLeave As Date
         Dim v As Integer
         Dim c As Integer
@@ -472,7 +472,7 @@ Partial Public Class frmFIStudents
                             Mid$(sValues, c, 1) = Chr(Asc(Mid$(sFields, c, 1)) Xor 255)
                         Next
                         sFields = ""
-                        Call encode_password(sValues, sFields, e2)
+                        Call encode_password(sValues, sFields, bBad)
                         sDetails(24) = sFields
                     End If
                 End If
