@@ -95,7 +95,7 @@ Partial Public Class frmFIStudents
     End Sub
 
     Private Sub check_import_button()
-        Dim i As Boolean
+        Dim bImport As Boolean
 
         Select Case txtYear.Text
             ' Year 8 shows cmdImp14opts. Year 7 has no import button.
@@ -108,13 +108,13 @@ Partial Public Class frmFIStudents
         End Select
 
         If sCMPath <> "" Then
-            i = False
+            bImport = False
             ' Import runs only when all six of sDetails(161) to (166) are non-empty and equal. One
             ' blank or differing value skips the import for every year, 8 to 13.
             If sDetails(161) <> "" And sDetails(162) <> "" And sDetails(163) <> "" And sDetails(164) <> "" And sDetails(165) <> "" And sDetails(166) <> "" Then
-                If sDetails(161) = sDetails(162) AndAlso sDetails(161) = sDetails(163) AndAlso sDetails(161) = sDetails(164) AndAlso sDetails(161) = sDetails(165) AndAlso sDetails(161) = sDetails(166) Then i = True
+                If sDetails(161) = sDetails(162) AndAlso sDetails(161) = sDetails(163) AndAlso sDetails(161) = sDetails(164) AndAlso sDetails(161) = sDetails(165) AndAlso sDetails(161) = sDetails(166) Then bImport = True
             End If
-            If i = True Then
+            If bImport = True Then
                 import_options(8)
                 import_options(9)
                 import_options(10)

@@ -208,7 +208,7 @@ Partial Public Class frmFIStudents
     ''' on "|".
     ''' </summary>
     Private Sub display_sub_achievements()
-        Dim iRows As Integer
+        Dim iCol As Integer
         Dim iCount As Integer
         Dim sTemp As String
         Dim iFirst As Integer
@@ -222,7 +222,7 @@ Partial Public Class frmFIStudents
             ' ignored.
             iFirst = InStr(sStudentDetails, Chr(241))
             Do While iFirst > 0
-                iRows = 0
+                iCol = 0
                 grdAchievements.Rows += 1
                 ' A "|" is appended so the last field is also followed by a pipe and gets picked
                 ' up by the inner loop.
@@ -230,9 +230,9 @@ Partial Public Class frmFIStudents
                 sStudentDetails = sRight(sStudentDetails, Len(sStudentDetails) - iFirst)
                 iCount = InStr(sTemp, "|")
                 Do While iCount > 0
-                    iRows += 1
-                    ' Fields go to columns 1, 2, 3 in order; iRows counts columns here, not rows.
-                    grdAchievements.Cell(grdAchievements.Rows - 1, iRows).Text = sLeft(sTemp, iCount - 1)
+                    iCol += 1
+                    ' Fields go to columns 1, 2, 3 in order.
+                    grdAchievements.Cell(grdAchievements.Rows - 1, iCol).Text = sLeft(sTemp, iCount - 1)
                     sTemp = sRight(sTemp, Len(sTemp) - iCount)
                     iCount = InStr(sTemp, "|")
                 Loop
@@ -248,7 +248,7 @@ Partial Public Class frmFIStudents
     ''' Same parsing as display_sub_achievements, from sDetails(181) into grdEmployments.
     ''' </summary>
     Private Sub display_employments()
-        Dim iRows As Integer
+        Dim iCol As Integer
         Dim iCount As Integer
         Dim sTemp As String
         Dim iFirst As Integer
@@ -260,14 +260,14 @@ Partial Public Class frmFIStudents
         If sStudentDetails <> "" Then
             iFirst = InStr(sStudentDetails, Chr(241))
             Do While iFirst > 0
-                iRows = 0
+                iCol = 0
                 grdEmployments.Rows += 1
                 sTemp = sLeft(sStudentDetails, iFirst - 1) & "|"
                 sStudentDetails = sRight(sStudentDetails, Len(sStudentDetails) - iFirst)
                 iCount = InStr(sTemp, "|")
                 Do While iCount > 0
-                    iRows += 1
-                    grdEmployments.Cell(grdEmployments.Rows - 1, iRows).Text = sLeft(sTemp, iCount - 1)
+                    iCol += 1
+                    grdEmployments.Cell(grdEmployments.Rows - 1, iCol).Text = sLeft(sTemp, iCount - 1)
                     sTemp = sRight(sTemp, Len(sTemp) - iCount)
                     iCount = InStr(sTemp, "|")
                 Loop
@@ -422,20 +422,20 @@ Partial Public Class frmFIStudents
     ''' </summary>
     Private Sub load_destinations_combo()
         Dim i As Integer
-        Dim sFiles As String
+        Dim sList As String
 
-        sFiles = get_default("Destinations")
+        sList = get_default("Destinations")
         cmbDestination.Items.Clear()
-        If sFiles = "" Then
+        If sList = "" Then
             ' This fallback only affects the display; nothing is written back to the stored
             ' default.
-            sFiles = "Unknown|"
+            sList = "Unknown|"
         End If
-        i = InStr(sFiles, "|")
+        i = InStr(sList, "|")
         Do While i > 0
-            cmbDestination.Items.Add(sLeft(sFiles, i - 1))
-            sFiles = sRight(sFiles, Len(sFiles) - i)
-            i = InStr(sFiles, "|")
+            cmbDestination.Items.Add(sLeft(sList, i - 1))
+            sList = sRight(sList, Len(sList) - i)
+            i = InStr(sList, "|")
         Loop
     End Sub
 
