@@ -13,10 +13,10 @@ Partial Public Class frmFIStudents
             MsgBox("No student selected")
             Exit Sub
         End If
-        Dim lStudentno As String
-        Dim sSQL As String
+        Dim sStudentno As String
+        Dim sFields As String
 
-        sSQL = "[Family name],[First names],[Preferred name],[SMS Number],[Yearlevel],[Class],[Group],[Gender],[Date of Birth]," & _
+        sFields = "[Family name],[First names],[Preferred name],[SMS Number],[Yearlevel],[Class],[Group],[Gender],[Date of Birth]," & _
         "[Ethnicity],[NSID],[Mailto],[CG1Name],[CG1Add1],[CG1Add2]" & _
         ",[CG1Add3],[CG1Add4],[CG1Hphone],[CG1Wphone],[CG1Cphone],[CG1Email],[CG2Name],[CG2Add1],[CG2Add2]" & _
         ",[CG2Add3],[CG2Add4],[CG2Hphone],[CG2Wphone],[CG2Cphone],[CG2Email],[Home phone],[Cell phone],[Email]," & _
@@ -26,31 +26,31 @@ Partial Public Class frmFIStudents
 
         ' sDetails(1) is the student number that keys every lookup below, so it must be filled
         ' before this routine runs.
-        lStudentno = sDetails(1)
-        sDetails(2) = retrievexMUSAC(1, 1, lStudentno)
-        sDetails(5) = retrievexMUSAC(2, 1, lStudentno)
-        sDetails(4) = retrievexMUSAC(3, 1, lStudentno)
-        sDetails(9) = retrievexMUSAC(16, 0, lStudentno)
+        sStudentno = sDetails(1)
+        sDetails(2) = retrievexMUSAC(1, 1, sStudentno)
+        sDetails(5) = retrievexMUSAC(2, 1, sStudentno)
+        sDetails(4) = retrievexMUSAC(3, 1, sStudentno)
+        sDetails(9) = retrievexMUSAC(16, 0, sStudentno)
 
-        sDetails(15) = retrievexMUSAC(710, 1, lStudentno)
-        sDetails(16) = retrievexMUSAC(711, 1, lStudentno)
-        sDetails(17) = retrievexMUSAC(720, 1, lStudentno)
-        sDetails(18) = retrievexMUSAC(7, 1, lStudentno)
-        sDetails(19) = retrievexMUSAC(8, 1, lStudentno)
-        sDetails(20) = retrievexMUSAC(9, 1, lStudentno)
-        sDetails(21) = retrievexMUSAC(10, 1, lStudentno)
-        sDetails(22) = retrievexMUSAC(767, 0, lStudentno)
-        sDetails(6) = retrievexMUSAC(17, 4, lStudentno)
-        sDetails(201) = retrievexMUSAC(18, 4, lStudentno)
+        sDetails(15) = retrievexMUSAC(710, 1, sStudentno)
+        sDetails(16) = retrievexMUSAC(711, 1, sStudentno)
+        sDetails(17) = retrievexMUSAC(720, 1, sStudentno)
+        sDetails(18) = retrievexMUSAC(7, 1, sStudentno)
+        sDetails(19) = retrievexMUSAC(8, 1, sStudentno)
+        sDetails(20) = retrievexMUSAC(9, 1, sStudentno)
+        sDetails(21) = retrievexMUSAC(10, 1, sStudentno)
+        sDetails(22) = retrievexMUSAC(767, 0, sStudentno)
+        sDetails(6) = retrievexMUSAC(17, 4, sStudentno)
+        sDetails(201) = retrievexMUSAC(18, 4, sStudentno)
 
-        sDetails(10) = retrievexMUSAC(22, 4, lStudentno)
-        sDetails(11) = retrievexMUSAC(244, 4, lStudentno)
-        sDetails(13) = retrievexMUSAC(23, 2, lStudentno)
-        sDetails(14) = retrievexMUSAC(120001, 5, lStudentno)
-        sDetails(25) = retrievexMUSAC(4, 1, lStudentno)
+        sDetails(10) = retrievexMUSAC(22, 4, sStudentno)
+        sDetails(11) = retrievexMUSAC(244, 4, sStudentno)
+        sDetails(13) = retrievexMUSAC(23, 2, sStudentno)
+        sDetails(14) = retrievexMUSAC(120001, 5, sStudentno)
+        sDetails(25) = retrievexMUSAC(4, 1, sStudentno)
 
-        retrieve_caregiver(1, lStudentno)
-        retrieve_caregiver(2, lStudentno)
+        retrieve_caregiver(1, sStudentno)
+        retrieve_caregiver(2, sStudentno)
 
 
         ' Every retrievexMUSAC and retrieve_caregiver call above needs this connection open, so
@@ -64,7 +64,7 @@ Partial Public Class frmFIStudents
         oData = New WDABase
         ' The argument is the bracketed column list built above, not a full statement; it names
         ' the fields that save_student writes from sDetails.
-        oData.save_student(0, (sSQL))
+        oData.save_student(0, (sFields))
         oData.Dispose()
 
         ' lStudentrec is copied before clear_student and put back after it, so display_student
