@@ -21,7 +21,7 @@ Public Class frmFIChangeddata
             MsgBox("You may not print from the demonstration version" & Chr(13) & "Contact Selbetor Software for further information")
             Exit Sub
         End If
-        rpt.DefaultUnit = CType(4, C1.C1PrintDocument.UnitTypeEnum)
+        rpt.DefaultUnit = C1.C1PrintDocument.UnitTypeEnum.Inch
         rpt.PageHeader.Height = 20
         rpt.PageFooter.Height = 20
         rpt.PageHeader.RenderText.Style.TextAlignHorz = C1.C1PrintDocument.AlignHorzEnum.Left

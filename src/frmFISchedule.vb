@@ -30,8 +30,8 @@ Partial Public Class frmFISchedule
         Dim WDA As WDABase
 		
 		iResponse = MsgBox("Do you wish to have all of the non-student entries shown recorded for every subsequent week this year?" & Chr(13) & "These will replace any non-student entries from next week on.", MsgBoxStyle.YesNo)
-		' 6 is the Yes result of a YesNo box; any other answer does nothing.
-		If iResponse = 6 Then
+		' Any answer but Yes does nothing.
+		If iResponse = MsgBoxResult.Yes Then
 			
 			sPrevdate = ""
 			

@@ -143,7 +143,7 @@ Public Class frmFISelection
     End Sub
 
     Private Sub txtcategory_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtcategory.KeyDown
-        If e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Enter Then
             Dim bCheck As Boolean
             Dim i As Integer
             bCheck = False
@@ -193,7 +193,7 @@ Public Class frmFISelection
             MsgBox("You must first select a category")
             Exit Sub
         End If
-        If e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Enter Then
             bCheck = False
             If txtEntry.Text <> "" Then
                 For i = 0 To ListBox3.Items.Count - 1

@@ -70,7 +70,7 @@ Partial Public Class frmFIStudents
 
     Private Sub frmFIStudents_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
 
-        If e.KeyValue = 18 Then
+        If e.KeyCode = Keys.Menu Then
             Beep()
         End If
 
