@@ -41,7 +41,7 @@ Public Class frmFIPopup
             ' The item is kept before save_entry clears the box, because the audit line needs it.
             Dim sItem As String = txtItem.Text
             save_entry()
-            If bFIStudent Then add_to_audit(VB.Format(Today, "dd/MM/yyyy").ToString, VB.Format(Now, "HH:mm").ToString, sUsername, lStudentpassed.ToString, "Added new event " & sItem)
+            If bFIStudent Then add_to_audit(VB.Format(Today, "dd/MM/yyyy"), VB.Format(Now, "HH:mm"), sUsername, lStudentpassed.ToString, "Added new event " & sItem)
         End If
     End Sub
 

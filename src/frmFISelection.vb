@@ -163,7 +163,7 @@ Public Class frmFISelection
                     save_categories()
                     If bFIStudent = True Then
                         ' Only student changes are audited. Staff edits leave no trail here.
-                        modFI.add_to_audit(Format(Today, "dd/MM/yyyy").ToString, Format(Now, "HH:mm").ToString, sUsername, lStudentpassed.ToString, "Added new category " & sCategory & " under " & sHead)
+                        modFI.add_to_audit(Format(Today, "dd/MM/yyyy"), Format(Now, "HH:mm"), sUsername, lStudentpassed.ToString, "Added new category " & sCategory & " under " & sHead)
                     End If
                 End If
                 txtcategory.Text = ""
@@ -208,7 +208,7 @@ Public Class frmFISelection
                     txtEntry.Text = ""
                     save_entries()
                     If bFIStudent = True Then
-                        modFI.add_to_audit(Format(Today, "dd/MM/yyyy").ToString, Format(Now, "HH:mm").ToString, sUsername, lStudentpassed.ToString, "Added " & sEntry & " to " & ListBox2.SelectedItem & " under " & sHead)
+                        modFI.add_to_audit(Format(Today, "dd/MM/yyyy"), Format(Now, "HH:mm"), sUsername, lStudentpassed.ToString, "Added " & sEntry & " to " & ListBox2.SelectedItem & " under " & sHead)
                     End If
                 End If
                 txtEntry.Text = ""

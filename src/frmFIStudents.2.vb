@@ -42,7 +42,6 @@ Partial Public Class frmFIStudents
         Dim sID As String
         Dim bBad As Boolean
         Dim dLeave As Date
-        Dim v As Integer
         Dim c As Integer
         Dim sLeaver As String
 
@@ -70,7 +69,7 @@ Partial Public Class frmFIStudents
         With oTest
             .SQL = "Update [Students] set [Changed] = 0"
             .InitialiseCommand()
-            v = .Command.ExecuteNonQuery
+            .Command.ExecuteNonQuery()
         End With
         oTest.Dispose()
 
@@ -218,7 +217,7 @@ Partial Public Class frmFIStudents
                         ' else is blanked.
                         If IsDate(sDetails(13)) Then
                             dLeave = "" & sDetails(13)
-                            sDetails(13) = Format(dLeave, "dd/MM/yyyy").ToString
+                            sDetails(13) = Format(dLeave, "dd/MM/yyyy")
                         Else
                             sDetails(13) = ""
                         End If

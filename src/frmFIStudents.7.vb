@@ -350,7 +350,7 @@ Partial Public Class frmFIStudents
             Dim i As Integer
             ' Filter choices are "All years", then the current year and the three years before it.
             For i = 1 To 4
-                .Items.Add(Val(Year(Today)) - (i - 1)).ToString
+                .Items.Add(Year(Today) - (i - 1))
             Next
             .Text = "All years"
         End With

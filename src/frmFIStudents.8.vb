@@ -64,7 +64,7 @@ Partial Public Class frmFIStudents
         oData = New WDABase
         ' The argument is the bracketed column list built above, not a full statement; it names
         ' the fields that save_student writes from sDetails.
-        oData.save_student(0, (sFields))
+        oData.save_student(0, sFields)
         oData.Dispose()
 
         ' lStudentrec is copied before clear_student and put back after it, so display_student
