@@ -25,8 +25,8 @@ Partial Public Class frmFIPrints
         Dim sText As String
         Dim sTitle As String
         Dim GenConnection As WDABase
-        Dim Genreader1 As DataTable
-        Dim genParams() As Object
+        Dim dtStudents As DataTable
+        Dim oStudent() As Object
 
         iPurpose = 6
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
@@ -110,22 +110,22 @@ Partial Public Class frmFIPrints
                 GenConnection.InitialiseCommand()
                 GenConnection.InitialiseDataAdapter()
 
-                Genreader1 = New DataTable
-                GenConnection.FillDataTable(Genreader1)
+                dtStudents = New DataTable
+                GenConnection.FillDataTable(dtStudents)
 
-                If Genreader1.Rows.Count > 0 Then
+                If dtStudents.Rows.Count > 0 Then
 
-                    For iCount = 0 To Genreader1.Rows.Count - 1
-                        genParams = Genreader1.Rows(iCount).ItemArray
+                    For iCount = 0 To dtStudents.Rows.Count - 1
+                        oStudent = dtStudents.Rows(iCount).ItemArray
                         iCol = 0
                         iRow = 0
                         sName = ""
                         ' Students whose year level was not selected are skipped.
-                        If InStr(sYears, "|" & genParams(0).ToString & "|") > 0 Then
+                        If InStr(sYears, "|" & oStudent(0).ToString & "|") > 0 Then
                             sYear = ""
                             sLine = ""
-                            sLine = "" & genParams(3)
-                            sText = get_ethnicity("" & genParams(2))
+                            sLine = "" & oStudent(3)
+                            sText = get_ethnicity("" & oStudent(2))
                             sText = sLeft(sText, 1)
                             ' Any other first letter, or none, leaves iCol at 0, the first ethnic
                             ' group.
@@ -143,7 +143,7 @@ Partial Public Class frmFIPrints
                             End Select
                             ' The trailing space keeps sLeft from working on an empty string. Any
                             ' gender not starting with "M" is counted in the female column.
-                            If sLeft("" & genParams(1) & " ", 1) = "M" Then
+                            If sLeft("" & oStudent(1) & " ", 1) = "M" Then
                                 iRow = 0
                             Else
                                 iRow = 1
@@ -162,8 +162,8 @@ Partial Public Class frmFIPrints
                                     ' An entry counts only if its year equals the student's
                                     ' current year level. The second field is skipped, and the
                                     ' event name runs up to the next "|".
-                                    If "" & genParams(0) = sLeft(sName, iPos - 1) Then
-                                        sYear = "" & genParams(0)
+                                    If "" & oStudent(0) = sLeft(sName, iPos - 1) Then
+                                        sYear = "" & oStudent(0)
                                         sName = sRight(sName, Len(sName) - iPos)
                                         iPos = InStr(sName, "|")
                                         If iPos > 0 Then

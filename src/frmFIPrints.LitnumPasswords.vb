@@ -46,8 +46,8 @@ Partial Public Class frmFIPrints
         Dim sText As String
         Dim sTitle As String
         Dim GenConnection As WDABase
-        Dim Genreader1 As DataTable
-        Dim genParams() As Object
+        Dim dtStudents As DataTable
+        Dim oStudent() As Object
         ' The requests that answer fill_years2's five rows, in the same order.
         Dim sRows() As String = {"Level 1 Numeracy", "Level 1 Literacy", "UE Numeracy", "Level 2 Reading", "Level 2 Writing"}
         Dim iRequests() As Integer = {186, 189, 187, 197, 198}
@@ -105,14 +105,14 @@ Partial Public Class frmFIPrints
                 GenConnection.InitialiseCommand()
                 GenConnection.InitialiseDataAdapter()
 
-                Genreader1 = New DataTable
-                GenConnection.FillDataTable(Genreader1)
+                dtStudents = New DataTable
+                GenConnection.FillDataTable(dtStudents)
 
-                For iCount = 0 To Genreader1.Rows.Count - 1
-                    genParams = Genreader1.Rows(iCount).ItemArray
-                    If InStr(sYears, "|" & genParams(0).ToString & "|") > 0 Then
+                For iCount = 0 To dtStudents.Rows.Count - 1
+                    oStudent = dtStudents.Rows(iCount).ItemArray
+                    If InStr(sYears, "|" & oStudent(0).ToString & "|") > 0 Then
                         iCol = 0
-                        sText = sLeft(get_ethnicity("" & genParams(2)), 1)
+                        sText = sLeft(get_ethnicity("" & oStudent(2)), 1)
                         Select Case sText
                             Case "E"
                                 iCol = 0
@@ -125,15 +125,15 @@ Partial Public Class frmFIPrints
                             Case "O"
                                 iCol = 4
                         End Select
-                        If sLeft("" & genParams(1) & " ", 1) = "M" Then
+                        If sLeft("" & oStudent(1) & " ", 1) = "M" Then
                             iRow = 0
                         Else
                             iRow = 1
                         End If
-                        sLine = "" & genParams(3)
+                        sLine = "" & oStudent(3)
                         For x = 0 To 4
                             If calculate_literacy_and_numeracy(sLine, iRequests(x)) = "Passed" Then
-                                sText = genParams(0).ToString & sRows(x)
+                                sText = oStudent(0).ToString & sRows(x)
                                 iGridRow = 0
                                 For n = 2 To .Rows - 1
                                     If .Cell(n, 0).Text = sText Then
