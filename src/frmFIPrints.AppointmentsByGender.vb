@@ -95,7 +95,7 @@ Partial Public Class frmFIPrints
                         If (datarow(1) & datarow(3) & datarow(4)) <> sLast Then
                             ' we have something that is within the time range
                             ' Do we want to ignore duplicate appointments? test on student name
-                            sLast = CType((datarow(1) & datarow(3) & datarow(4)), String)
+                            sLast = datarow(1) & datarow(3) & datarow(4)
                             ' Negative student IDs go only to the totals row in column 19. They do
                             ' not raise incount, so a period holding only these still reports that
                             ' nothing was found.

@@ -128,7 +128,7 @@ Partial Public Class frmFIPrints
                 rtbDoc.Focus()
                 ' The placeholder goes in at the caret at once, so the save below holds it. For
                 ' code 101 this puts "{Spec.col(101)} " with a trailing space.
-                rtbDoc.SelectedText = "{Spec.col(" & grdData.Cell(frow, 0).Text.ToString & ")} "
+                rtbDoc.SelectedText = "{Spec.col(" & grdData.Cell(frow, 0).Text & ")} "
                 ' Column 3 is the RTF that grdDocs_Click loads back into the editor.
                 grdDocs.Cell(iDocrow, 3).Text = rtbDoc.Rtf
                 load_docdetails()
@@ -149,7 +149,7 @@ Partial Public Class frmFIPrints
                 rtbDoc.Focus()
                 ' Same scheme as the field placeholders, but it uses Spec.table. For code 107 this
                 ' puts "{Spec.table(107)} ".
-                rtbDoc.SelectedText = "{Spec.table(" & grdTables.Cell(frow, 0).Text.ToString & ")} "
+                rtbDoc.SelectedText = "{Spec.table(" & grdTables.Cell(frow, 0).Text & ")} "
                 grdDocs.Cell(iDocrow, 3).Text = rtbDoc.Rtf
                 load_docdetails()
                 Dim wdaDoc As New WDABase

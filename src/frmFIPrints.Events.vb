@@ -188,16 +188,16 @@ Partial Public Class frmFIPrints
                                                     ' are column 3*2+1+1 = 8, the group total 9, the
                                                     ' girls column 17 and the overall column 18.
                                                     n = 3 * iCol + iRow + 1
-                                                    grdAnalysis.Cell(iGridRow, n).Text = (Val("" & CStr(grdAnalysis.Cell(iGridRow, n).Text)) + 1).ToString '(1) total number of events
+                                                    grdAnalysis.Cell(iGridRow, n).Text = (Val("" & grdAnalysis.Cell(iGridRow, n).Text) + 1).ToString '(1) total number of events
 
                                                     n = 3 * iCol + 3
-                                                    grdAnalysis.Cell(iGridRow, n).Text = (Val("" & CStr(grdAnalysis.Cell(iGridRow, n).Text)) + 1).ToString '(1) number students attending some events
+                                                    grdAnalysis.Cell(iGridRow, n).Text = (Val("" & grdAnalysis.Cell(iGridRow, n).Text) + 1).ToString '(1) number students attending some events
 
                                                     n = 15 + iRow + 1
-                                                    grdAnalysis.Cell(iGridRow, n).Text = (Val("" & CStr(grdAnalysis.Cell(iGridRow, n).Text)) + 1).ToString '(1) number of boys/girls events
+                                                    grdAnalysis.Cell(iGridRow, n).Text = (Val("" & grdAnalysis.Cell(iGridRow, n).Text) + 1).ToString '(1) number of boys/girls events
 
                                                     n = 18
-                                                    grdAnalysis.Cell(iGridRow, n).Text = (Val("" & CStr(grdAnalysis.Cell(iGridRow, n).Text)) + 1).ToString '(1) number of students attending events
+                                                    grdAnalysis.Cell(iGridRow, n).Text = (Val("" & grdAnalysis.Cell(iGridRow, n).Text) + 1).ToString '(1) number of students attending events
 
                                                 End If
 
