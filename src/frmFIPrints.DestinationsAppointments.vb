@@ -365,7 +365,7 @@ Partial Public Class frmFIPrints
         Dim l As Integer
         Dim iCount As Integer
 
-        Dim sql_a As String
+        Dim sYearlevel As String
 
 
         Dim sQuery As String
@@ -382,7 +382,7 @@ Partial Public Class frmFIPrints
 
         Dim s_yeargroup As String
         Dim ypt As Integer
-        Dim sClassid As String
+        Dim sGroup As String
 
         Me.TabControl1.SelectedIndex = 1
         sListoflevels = "|"
@@ -467,8 +467,8 @@ Partial Public Class frmFIPrints
                     ' Appointments whose Purpose reads as -999 are left out even when their date
                     ' is in range.
                     If k >= l2 And k <= l3 And Val("" & datrow(4)) <> -999 Then
-                        sql_a = ""
-                        sClassid = ""
+                        sYearlevel = ""
+                        sGroup = ""
                         da3 = New WDABase
                         da3.OpenConnection()
                         ' A separate connection is opened for each in-range appointment to fetch
@@ -480,15 +480,15 @@ Partial Public Class frmFIPrints
                         datatab3 = New DataTable
                         da3.FillDataTable(datatab3)
                         If datatab3.Rows.Count > 0 Then
-                            sql_a = "" & datatab3.Rows(0)(0)
-                            sClassid = "" & datatab3.Rows(0)(1)
+                            sYearlevel = "" & datatab3.Rows(0)(0)
+                            sGroup = "" & datatab3.Rows(0)(1)
                         End If
                         datatab3.Dispose()
                         da3.CloseConnection()
                         da3.Dispose()
-                        If (Me.optFormat4.Checked = True And InStr(sClass, "|" & sClassid & "|") > 0 _
+                        If (Me.optFormat4.Checked = True And InStr(sClass, "|" & sGroup & "|") > 0 _
                                 Or Me.optFormat4.Checked = False) _
-                                AndAlso InStr(sListoflevels, "|" & sql_a & "|") > 0 Then
+                                AndAlso InStr(sListoflevels, "|" & sYearlevel & "|") > 0 Then
                             l = l + 1
                             Me.grdAnalysis.Cell(l, 0).Text = "" & datrow(2).ToString
                             Me.grdAnalysis.Cell(l, 1).Text = "" & datrow(6).ToString
@@ -498,15 +498,15 @@ Partial Public Class frmFIPrints
                                 End If
                                 Me.grdAnalysis.Cell(l, 2).Text = "" & datrow(7).ToString
                             ElseIf Me.optFormat4.Checked = True Then
-                                If InStr(sLevelsRequired, "|" & sClassid & "|") = 0 Then
-                                    sLevelsRequired = sLevelsRequired & sClassid & "|"
+                                If InStr(sLevelsRequired, "|" & sGroup & "|") = 0 Then
+                                    sLevelsRequired = sLevelsRequired & sGroup & "|"
                                 End If
-                                Me.grdAnalysis.Cell(l, 2).Text = "" & sClassid
+                                Me.grdAnalysis.Cell(l, 2).Text = "" & sGroup
                             ElseIf Me.optFormat2.Checked = True Then
                                 ' Column 2 holds the section key that the print loop compares with
                                 ' s_yeargroup: class, group or year. In the All format it holds
                                 ' the class only for display.
-                                Me.grdAnalysis.Cell(l, 2).Text = sql_a
+                                Me.grdAnalysis.Cell(l, 2).Text = sYearlevel
                             Else
                                 Me.grdAnalysis.Cell(l, 2).Text = "" & datrow(7).ToString
                             End If
