@@ -201,36 +201,36 @@ Partial Public Class frmFIPrints
             Me.cpd1.PageFooter.RenderText.Style.TextAlignVert = AlignVertEnum.Center
             Me.cpd1.PageFooter.RenderText.Text = "Between " + Format(dtpTmp1, "dd/MM/yyyy") + " and " + Format(dtpTmp2, "dd/MM/yyyy") + " for " + Me.cmbUsers.Text
 
-            Dim oLitnum As RenderTable
-            oLitnum = New RenderTable(Me.cpd1)
+            Dim oHeadings As RenderTable
+            oHeadings = New RenderTable(Me.cpd1)
 
             ' Set up table styles
-            oLitnum.Body.StyleTableCell.Font = New Font("Tahoma", 8, FontStyle.Bold)
+            oHeadings.Body.StyleTableCell.Font = New Font("Tahoma", 8, FontStyle.Bold)
             ' The column widths keep the two tables aligned. Here 2.4 + 9 × 2.7 + 0.9 = 27.6 cm,
             ' and the numbers table has 2.4 + 28 × 0.9 = 27.6 cm. Each 2.7 cm heading spans one
             ' M/F/T triple.
-            oLitnum.Columns.AddSome(11)
-            oLitnum.Body.Rows.AddSome(1)
-            oLitnum.Body.Rows(0).HeightStr = "0.6cm"
-            oLitnum.Columns(0).WidthStr = "2.4cm"
+            oHeadings.Columns.AddSome(11)
+            oHeadings.Body.Rows.AddSome(1)
+            oHeadings.Body.Rows(0).HeightStr = "0.6cm"
+            oHeadings.Columns(0).WidthStr = "2.4cm"
             For i = 1 To 9
-                oLitnum.Columns(i).WidthStr = "2.7cm"
-                oLitnum.StyleTableCell.BackColor = Color.PaleGoldenrod
+                oHeadings.Columns(i).WidthStr = "2.7cm"
+                oHeadings.StyleTableCell.BackColor = Color.PaleGoldenrod
             Next
-            oLitnum.Columns(10).WidthStr = "0.9cm"
+            oHeadings.Columns(10).WidthStr = "0.9cm"
 
-            ' Fill littable Headings
-            oLitnum.Body.Cell(0, 0).RenderText.Text = "Purpose"
-            oLitnum.Body.Cell(0, 1).RenderText.Text = "Year 7"
-            oLitnum.Body.Cell(0, 2).RenderText.Text = "Year 8"
-            oLitnum.Body.Cell(0, 3).RenderText.Text = "Year 9"
-            oLitnum.Body.Cell(0, 4).RenderText.Text = "Year 10"
-            oLitnum.Body.Cell(0, 5).RenderText.Text = "Year 11"
-            oLitnum.Body.Cell(0, 6).RenderText.Text = "Year 12"
-            oLitnum.Body.Cell(0, 7).RenderText.Text = "Year 13"
-            oLitnum.Body.Cell(0, 8).RenderText.Text = "Year 14"
-            oLitnum.Body.Cell(0, 9).RenderText.Text = "Totals"
-            oLitnum.Body.Cell(0, 10).RenderText.Text = "Non"
+            ' Fill the headings table
+            oHeadings.Body.Cell(0, 0).RenderText.Text = "Purpose"
+            oHeadings.Body.Cell(0, 1).RenderText.Text = "Year 7"
+            oHeadings.Body.Cell(0, 2).RenderText.Text = "Year 8"
+            oHeadings.Body.Cell(0, 3).RenderText.Text = "Year 9"
+            oHeadings.Body.Cell(0, 4).RenderText.Text = "Year 10"
+            oHeadings.Body.Cell(0, 5).RenderText.Text = "Year 11"
+            oHeadings.Body.Cell(0, 6).RenderText.Text = "Year 12"
+            oHeadings.Body.Cell(0, 7).RenderText.Text = "Year 13"
+            oHeadings.Body.Cell(0, 8).RenderText.Text = "Year 14"
+            oHeadings.Body.Cell(0, 9).RenderText.Text = "Totals"
+            oHeadings.Body.Cell(0, 10).RenderText.Text = "Non"
 
             Dim oNumbers As RenderTable
             oNumbers = New RenderTable(Me.cpd1)
@@ -272,7 +272,7 @@ Partial Public Class frmFIPrints
             Me.cpd1.StartDoc()
             Me.cpd1.RenderBlockText("Analysis of appointments with " + Me.cmbUsers.Text + " between " + Format(dtpTmp1, "dd/MM/yyyy") + " and " + Format(dtpTmp2, "dd/MM/yyyy"))
             Me.cpd1.RenderBlockText(" ")
-            Me.cpd1.RenderBlock(oLitnum)
+            Me.cpd1.RenderBlock(oHeadings)
             Me.cpd1.RenderBlock(oNumbers)
             Me.cpd1.RenderBlockText(" " + vbCrLf)
 
