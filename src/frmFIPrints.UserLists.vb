@@ -15,7 +15,6 @@ Partial Public Class frmFIPrints
 
         Dim lRecno As Long, lTotal As Long, lPagewidth As Long
         Dim cL3 As WDABase
-        Dim sWork As String
 
         ' This builds "|A|B|" from the selected items. When all students are chosen it stays "|"
         ' and is not used.
@@ -122,7 +121,6 @@ Partial Public Class frmFIPrints
             If dt.Rows.Count > 0 Then
                 For i = 0 To dt.Rows.Count - 1
                     bRowOK = False
-                    sWork = "" & dt.Rows(i)(3)
 
                     lRecno = Val("" & dt.Rows(i)(0))
 
@@ -214,7 +212,6 @@ Partial Public Class frmFIPrints
     Private Sub print_year(ByVal sGroup As String, ByRef bStarted As Boolean, ByVal iFlag As Integer)
         Dim cFI As New WDABase
         Dim dt As DataTable
-        Dim bRowOK As Boolean
         Dim i As Integer, lKidrec As Long
 
         dt = New DataTable
@@ -269,10 +266,6 @@ Partial Public Class frmFIPrints
 
 
             For i = 0 To dt.Rows.Count - 1
-                bRowOK = False
-
-                Dim sWork As String = "" & dt.Rows(i)(3)
-
                 lKidrec = Val("" & dt.Rows(i)(0))
 
                 print_kid(lKidrec, iFlag)
