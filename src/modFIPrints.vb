@@ -17,7 +17,7 @@ Partial Module modFIPrints
 	Private Sub calc_litnum(ByVal lrec As Long)
 		Dim iCount As Integer
 		Dim iNumlit(10) As Integer
-		Dim lStudNum As Integer
+		Dim iList As Integer
 		Dim iLit As Integer
 		Dim iDummy As Integer
 		Dim iItem As Long
@@ -45,9 +45,9 @@ Partial Module modFIPrints
         End With
         ' Each list is delimited by "|", so a lookup of "|number|" cannot match a longer number
         ' that contains it.
-        For lStudNum = 1 To 10
-            sStandards(lStudNum) = "|"
-        Next lStudNum
+        For iList = 1 To 10
+            sStandards(iList) = "|"
+        Next iList
         'open standards file
         sMessage = ""
         ' Without the file the grid keeps its labels but shows no results.
