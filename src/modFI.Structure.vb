@@ -91,7 +91,7 @@ Partial Module modFI
     End Sub
 
     Public Sub create_documents()
-        'read by position: frmFIPrints.9 load_docs, sDocDetails(0 to 7), WDABase.save_document
+        'read by position: frmFIPrints load_docs, sDocDetails(0 to 7), WDABase.save_document
         run_sql("CREATE TABLE [Documents] ([ID] COUNTER, [Title] nvarchar(50), [Type] nvarchar(12), [Contents] Memo, " & _
             "[Logo] nvarchar(60), [Position] nvarchar(5), [Size] nvarchar(5), [Format] int)")
     End Sub
