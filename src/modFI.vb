@@ -2,9 +2,6 @@ Imports System.Data.OleDb
 Imports System.Drawing.Color
 Imports System.IO
 Imports Microsoft.Win32
-Imports fi.xl
-Imports fi.fxControl
-Imports fi.fxschedule
 
 Partial Module modFI 'this contains a whole heap of useful functions
     Public sSitename As String
