@@ -86,7 +86,7 @@ Partial Module modFI
         Dim iTopic As Long
         Dim sPart1, sPart2, sPart3, sPart5, sPart6 As String
 
-        Dim iMale(10) As Integer
+        Dim iGroupcredits(10) As Integer
         calculate_literacy_and_numeracy = ""
         If Not bLoaded Then
             For i = 1 To 10
@@ -222,25 +222,25 @@ Partial Module modFI
                     ' Lists are tried from 10 down to 1, and a standard is credited only to the
                     ' first list that holds it.
                     If InStr(sValueslist(10), sPart2) > 0 Then
-                        iMale(10) = iMale(10) + Val(sPart5)
+                        iGroupcredits(10) = iGroupcredits(10) + Val(sPart5)
                     ElseIf InStr(sValueslist(9), sPart2) > 0 Then
-                        iMale(9) = iMale(9) + Val(sPart5)
+                        iGroupcredits(9) = iGroupcredits(9) + Val(sPart5)
                     ElseIf InStr(sValueslist(8), sPart2) > 0 Then
-                        iMale(8) = iMale(8) + Val(sPart5)
+                        iGroupcredits(8) = iGroupcredits(8) + Val(sPart5)
                     ElseIf InStr(sValueslist(7), sPart2) > 0 Then
-                        iMale(7) = iMale(7) + Val(sPart5)
+                        iGroupcredits(7) = iGroupcredits(7) + Val(sPart5)
                     ElseIf InStr(sValueslist(6), sPart2) > 0 Then
-                        iMale(6) = iMale(6) + Val(sPart5)
+                        iGroupcredits(6) = iGroupcredits(6) + Val(sPart5)
                     ElseIf InStr(sValueslist(5), sPart2) > 0 Then
-                        iMale(5) = iMale(5) + Val(sPart5)
+                        iGroupcredits(5) = iGroupcredits(5) + Val(sPart5)
                     ElseIf InStr(sValueslist(4), sPart2) > 0 Then
-                        iMale(4) = iMale(4) + Val(sPart5)
+                        iGroupcredits(4) = iGroupcredits(4) + Val(sPart5)
                     ElseIf InStr(sValueslist(3), sPart2) > 0 Then
-                        iMale(3) = iMale(3) + Val(sPart5)
+                        iGroupcredits(3) = iGroupcredits(3) + Val(sPart5)
                     ElseIf InStr(sValueslist(2), sPart2) > 0 Then
-                        iMale(2) = iMale(2) + Val(sPart5)
+                        iGroupcredits(2) = iGroupcredits(2) + Val(sPart5)
                     ElseIf InStr(sValueslist(1), sPart2) > 0 Then
-                        iMale(1) = iMale(1) + Val(sPart5)
+                        iGroupcredits(1) = iGroupcredits(1) + Val(sPart5)
                     End If
 
                 End If
@@ -253,86 +253,86 @@ Partial Module modFI
         If iRequest = 1 Then
             sPart6 = ""
             For i = 1 To 10
-                sPart6 = sPart6 & iMale(i).ToString & "|"
+                sPart6 = sPart6 & iGroupcredits(i).ToString & "|"
             Next i
             calculate_literacy_and_numeracy = sPart6
 
         ElseIf iRequest = 185 Then
-            calculate_literacy_and_numeracy = iMale(1).ToString
+            calculate_literacy_and_numeracy = iGroupcredits(1).ToString
 
         ElseIf iRequest = 186 Then
             calculate_literacy_and_numeracy = "No"
             ' More than 9 means 10 or more credits.
-            If iMale(1) > 9 Then calculate_literacy_and_numeracy = "Passed"
+            If iGroupcredits(1) > 9 Then calculate_literacy_and_numeracy = "Passed"
 
         ElseIf iRequest = 187 Then
             calculate_literacy_and_numeracy = "No"
             ' More than 14 means 15 or more credits.
-            If iMale(1) > 14 Then calculate_literacy_and_numeracy = "Passed"
+            If iGroupcredits(1) > 14 Then calculate_literacy_and_numeracy = "Passed"
         ElseIf iRequest = 188 Then
-            calculate_literacy_and_numeracy = iMale(2).ToString
+            calculate_literacy_and_numeracy = iGroupcredits(2).ToString
         ElseIf iRequest = 189 Then
             calculate_literacy_and_numeracy = "No"
-            If iMale(2) > 9 Then calculate_literacy_and_numeracy = "Passed"
+            If iGroupcredits(2) > 9 Then calculate_literacy_and_numeracy = "Passed"
 
         ElseIf iRequest = 190 Then
-            calculate_literacy_and_numeracy = iMale(4).ToString
+            calculate_literacy_and_numeracy = iGroupcredits(4).ToString
         ElseIf iRequest = 191 Then
-            calculate_literacy_and_numeracy = iMale(5).ToString
+            calculate_literacy_and_numeracy = iGroupcredits(5).ToString
         ElseIf iRequest = 192 Then
-            calculate_literacy_and_numeracy = iMale(6).ToString
+            calculate_literacy_and_numeracy = iGroupcredits(6).ToString
         ElseIf iRequest = 193 Then
-            calculate_literacy_and_numeracy = iMale(7).ToString
+            calculate_literacy_and_numeracy = iGroupcredits(7).ToString
 
         ElseIf iRequest = 194 Then
-            calculate_literacy_and_numeracy = iMale(8).ToString
+            calculate_literacy_and_numeracy = iGroupcredits(8).ToString
 
             'NUMERACY ITEMS
         ElseIf iRequest = 195 Then
-            calculate_literacy_and_numeracy = iMale(9).ToString
+            calculate_literacy_and_numeracy = iGroupcredits(9).ToString
         ElseIf iRequest = 196 Then
-            calculate_literacy_and_numeracy = iMale(10).ToString
+            calculate_literacy_and_numeracy = iGroupcredits(10).ToString
 
         ElseIf iRequest = 197 Or iRequest = 198 Then
             ' Group 4 credits are added into group 7 before the checks below, so both count
             ' together.
-            iMale(7) = iMale(7) + iMale(4)
+            iGroupcredits(7) = iGroupcredits(7) + iGroupcredits(4)
             calculate_literacy_and_numeracy = "No"
-            iTimes = iMale(7)
+            iTimes = iGroupcredits(7)
             ' Each check needs more than 3 credits, i.e. at least 4. When group 5 alone falls
             ' short, group 7 makes up the difference, and iTimes holds the count carried into the
             ' group 6 check.
-            If iMale(5) > 3 Then
+            If iGroupcredits(5) > 3 Then
                 If iRequest = 197 Then calculate_literacy_and_numeracy = "Passed"
             Else
-                If (iMale(5) + iMale(7)) > 3 Then
+                If (iGroupcredits(5) + iGroupcredits(7)) > 3 Then
                     If iRequest = 197 Then calculate_literacy_and_numeracy = "Passed"
-                    iTimes = iTimes + iMale(5) - 4
+                    iTimes = iTimes + iGroupcredits(5) - 4
                 End If
             End If
-            If iMale(6) > 3 Then
+            If iGroupcredits(6) > 3 Then
                 If iRequest = 198 Then calculate_literacy_and_numeracy = "Passed"
             Else
-                If (iMale(6) + iTimes) > 3 Then
+                If (iGroupcredits(6) + iTimes) > 3 Then
                     If iRequest = 198 Then calculate_literacy_and_numeracy = "Passed"
                 End If
             End If
 
             ' Groups 8, 9 and 10 are tried only when the first route left the result at "No".
             If calculate_literacy_and_numeracy = "No" Then
-                iTimes = iMale(10)
-                If iMale(8) > 3 Then
+                iTimes = iGroupcredits(10)
+                If iGroupcredits(8) > 3 Then
                     If iRequest = 197 Then calculate_literacy_and_numeracy = "Passed"
                 Else
-                    If (iMale(8) + iMale(10)) > 3 Then
+                    If (iGroupcredits(8) + iGroupcredits(10)) > 3 Then
                         If iRequest = 197 Then calculate_literacy_and_numeracy = "Passed"
-                        iTimes = iTimes + iMale(8) - 4
+                        iTimes = iTimes + iGroupcredits(8) - 4
                     End If
                 End If
-                If iMale(9) > 3 Then
+                If iGroupcredits(9) > 3 Then
                     If iRequest = 198 Then calculate_literacy_and_numeracy = "Passed"
                 Else
-                    If (iMale(9) + iTimes) > 3 Then
+                    If (iGroupcredits(9) + iTimes) > 3 Then
                         If iRequest = 198 Then calculate_literacy_and_numeracy = "Passed"
                     End If
                 End If
