@@ -170,8 +170,7 @@ Public Class WDABase
     Public Function ExecuteStoredProcedure() As Integer
         Try
             Me.OpenConnection()
-            Dim iReturnCode As Integer = Command.ExecuteNonQuery
-            Return iReturnCode
+            Return Command.ExecuteNonQuery
 
         Catch e As OleDbException
             Throw New Exception(e.Message, e.InnerException)
@@ -187,7 +186,6 @@ Public Class WDABase
     ''' failed. lRec goes into the statement as a number.
     ''' </summary>
     Public Sub delete_student(ByVal lRec As Long)
-        Dim lRetval As Long
 
         SQL = "DELETE * FROM [Students] WHERE [ID] = " & lRec.ToString
 
@@ -195,7 +193,7 @@ Public Class WDABase
 
         Try
             OpenConnection()
-            lRetval = Command.ExecuteNonQuery
+            Command.ExecuteNonQuery()
             CloseConnection()
 
         Catch
@@ -238,7 +236,6 @@ Public Class WDABase
     ''' </summary>
     Public Sub save_student_text_data(ByVal lRec As Long, ByVal sField As String, ByVal sText As String)
 
-        Dim iRows As Integer
         Dim sFields As String
 
         sFields = sField & " = ?"
@@ -249,7 +246,7 @@ Public Class WDABase
         Command.Parameters.AddWithValue(sField, "" & sText)
         OpenConnection()
 
-        iRows = Command.ExecuteNonQuery
+        Command.ExecuteNonQuery()
 
         CloseConnection()
 
@@ -1051,7 +1048,7 @@ Public Class WDABase
 
         OpenConnection()
 
-        i = Command.ExecuteNonQuery
+        Command.ExecuteNonQuery()
 
         CloseConnection()
 
@@ -1099,7 +1096,6 @@ Public Class WDABase
     Public Sub save_appointment(ByRef lRecid As Long, ByVal sFieldsin As String)
 
         Dim save_new As Boolean
-        Dim i As Integer
         Dim xfer_pos As Integer
         Dim sTemp As String
         Dim stofield As String
@@ -1217,7 +1213,7 @@ Public Class WDABase
 
         OpenConnection()
 
-        i = Command.ExecuteNonQuery
+        Command.ExecuteNonQuery()
 
         CloseConnection()
 
@@ -1265,7 +1261,7 @@ Public Class WDABase
         Try
             InitialiseCommand()
             OpenConnection()
-            Dim lRetval As Long = Command.ExecuteNonQuery
+            Command.ExecuteNonQuery()
             CloseConnection()
 
         Catch
@@ -1300,7 +1296,6 @@ Public Class WDABase
     Public Sub save_employer(ByRef lRecid As Long, ByVal sFieldsin As String)
 
         Dim save_new As Boolean
-        Dim i As Integer
         Dim xfer_pos As Integer
         Dim q As String
         Dim stofield As String
@@ -1394,7 +1389,7 @@ Public Class WDABase
 
         OpenConnection()
 
-        i = Command.ExecuteNonQuery
+        Command.ExecuteNonQuery()
 
         CloseConnection()
 
@@ -1436,7 +1431,7 @@ Public Class WDABase
         InitialiseCommand()
 
         OpenConnection()
-        Dim lRetval As Long = Command.ExecuteNonQuery
+        Command.ExecuteNonQuery()
         CloseConnection()
     End Sub
 
@@ -1448,7 +1443,6 @@ Public Class WDABase
 
         Dim c As Integer
         Dim save_new As Boolean
-        Dim retval As Integer
         Dim xfer_pos As Integer
         Dim stofield As String
         Dim q As String = ""
@@ -1588,7 +1582,7 @@ Public Class WDABase
 
         OpenConnection()
 
-        retval = Command.ExecuteNonQuery
+        Command.ExecuteNonQuery()
 
         CloseConnection()
 
@@ -1634,7 +1628,7 @@ Public Class WDABase
         SQL = sSql
         InitialiseCommand()
         OpenConnection()
-        Dim iresp As Integer = Command.ExecuteNonQuery
+        Command.ExecuteNonQuery()
         CloseConnection()
     End Sub
 

@@ -356,14 +356,13 @@ forhere:
         Dim cmdCommand As OleDbCommand
         Dim cnnConnection As OleDbConnection
         Dim sTemp As String
-        Dim iTemp As Integer
         'this routine adds the interests, skills, favsubs, bestsbs, qualities, values, achievements, goals, ideas, dest14, year14opts field to the student file
         cnnConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & dbname & ";Jet OLEDB:database Password=DB_PASSWORD_PLACEHOLDER;")
         cnnConnection.Open()
         On Error GoTo L0
         sTemp = "Select [Interests14] from [Students]"
         cmdCommand = New OleDbCommand(sTemp, cnnConnection)
-        iTemp = cmdCommand.ExecuteNonQuery()
+        cmdCommand.ExecuteNonQuery()
         cmdCommand.Dispose()
         cnnConnection.Close()
         cnnConnection.Dispose()
@@ -439,20 +438,20 @@ L0:
         wda.SQL = "UPDATE [Links] Set [Description] = 'Auckland University of Technology' where ucase([Description]) = 'AUCKLAND UNIVERSITY OF TECHNOLOGY'"
         wda.OpenConnection()
         wda.InitialiseCommand()
-        Dim iTemp As Integer = wda.Command.ExecuteNonQuery()
+        wda.Command.ExecuteNonQuery()
         wda.Dispose()
         Dim wda1 As New WDABase
         wda1.OpenConnection()
         wda1.SQL = "UPDATE [Links] Set [Sublink] = 'Universities' where ucase([Description]) = 'AUCKLAND UNIVERSITY OF TECHNOLOGY'"
         wda1.InitialiseCommand()
-        iTemp = wda1.Command.ExecuteNonQuery()
+        wda1.Command.ExecuteNonQuery()
         wda1.Dispose()
 
         Dim wda2 As New WDABase
         wda2.OpenConnection()
         wda2.SQL = "INSERT INTO [Links] ([LinkID],[Sublink],[Description],[Link],[Submitted]) VALUES (0,'Auckland Tertiary','Manukau Institue of Technology','http://www.mit.ac.nz',True)"
         wda2.InitialiseCommand()
-        iTemp = wda2.Command.ExecuteNonQuery()
+        wda2.Command.ExecuteNonQuery()
         wda2.Dispose()
 
     End Sub
@@ -593,7 +592,7 @@ L0:
                 wda1.OpenConnection()
                 wda1.SQL = "Insert Into [Structests] ([ID], [Title]) Values ('999' , '" & sTest & "')"
                 wda1.InitialiseCommand()
-                iTemp = wda1.Command.ExecuteNonQuery()
+                wda1.Command.ExecuteNonQuery()
                 wda1.Dispose()
             Catch ExcDB As System.Data.OleDb.OleDbException
                 Throw New Exception(ExcDB.Message, ExcDB.InnerException)
@@ -635,7 +634,7 @@ L0:
                 wda1.OpenConnection()
                 wda1.SQL = "Insert Into [Defaults] ([Description], [Value]) Values ('" & twinapostrophes(sWhich) & "' , '" & twinapostrophes(sOput) & "')"
                 wda1.InitialiseCommand()
-                iTemp = wda1.Command.ExecuteNonQuery()
+                wda1.Command.ExecuteNonQuery()
                 wda1.Dispose()
             Catch ExcDB As System.Data.OleDb.OleDbException
                 Throw New Exception(ExcDB.Message, ExcDB.InnerException)
@@ -656,7 +655,7 @@ L0:
                 wda1.OpenConnection()
                 wda1.SQL = "Delete * from [" & sTablename & "] where [" & sFieldname & "] = '" & twinapostrophes(sFieldentry) & "'"
                 wda1.InitialiseCommand()
-                iTemp = wda1.Command.ExecuteNonQuery()
+                wda1.Command.ExecuteNonQuery()
                 wda1.Dispose()
             Catch ExcDB As System.Data.OleDb.OleDbException
                 Throw New Exception(ExcDB.Message, ExcDB.InnerException)
@@ -679,7 +678,7 @@ L0:
                 wda1.InitialiseCommand()
                 wda1.Command.Parameters.AddWithValue(sTestfield, sTestvalue)
                 wda1.Command.Parameters.AddWithValue(sFieldname, sFieldentry)
-                iTemp = wda1.Command.ExecuteNonQuery()
+                wda1.Command.ExecuteNonQuery()
                 wda1.Dispose()
             Catch ExcDB As System.Data.OleDb.OleDbException
                 Throw New Exception(ExcDB.Message, ExcDB.InnerException)
