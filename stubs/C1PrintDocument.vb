@@ -18,7 +18,7 @@ Imports System.Windows.Forms
 
 Namespace Global.C1.C1PrintDocument
 
-    ' Only the member the code names: CType(4, UnitTypeEnum) and UnitTypeEnum.Inch.
+    ' Only the member the code uses: Inch, whose value is 4.
     Public Enum UnitTypeEnum
         Inch = 4
     End Enum
